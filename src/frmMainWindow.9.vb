@@ -1,0 +1,252 @@
+Imports Microsoft.Office.Interop
+
+Namespace RenreDex
+Partial Public Class frmMainWindow
+    Inherits System.Windows.Forms.Form
+
+    Public Sub loadAutomatic()
+        Dim strArray As String = ""
+
+        strArray = GetSetting("SmartTools", "OlFormatNumbers", "TelephonDatafieldsAuto", "")
+
+        ' A policy value under HKCU\Software\Policies overrides the user's own saved data field
+        ' list, so an administrator can fix the fields.
+        If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers") IsNot Nothing Then
+            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFields") IsNot Nothing Then
+                strArray = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFields"))
+            End If
+        End If
+
+        If strArray <> "" Then
+            ' Each entry must be an integer, as in "1;4;7". The values are appended, so
+            ' arrSelectedDatafields must already exist and is not cleared here.
+            Dim daten As String() = strArray.Split(New String() {";"}, StringSplitOptions.None)
+            For Each datenfeld As String In daten
+                Dim datensatzIndex As Integer = CInt(datenfeld)
+                arrSelectedDatafields.Add(datensatzIndex)
+            Next
+
+        End If
+
+        Me.cbZielformat.SelectedIndex = CInt(GetSetting("SmartTools", "OlFormatNumbers", "TargetFormatAuto", 0))
+
+        ' Only target format 8 uses a mask, with this default when none is stored.
+        If Me.cbZielformat.SelectedIndex = 8 Then
+            Me.telephoneNumberMask = GetSetting("SmartTools", "OlFormatNumbers", "TargetFormatAutoMask", "~ZT+~CC ~(~AC~) ~CN")
+        End If
+
+        ' objRufnummer must exist before this call, because its controls receive the
+        ' block-dividing and direct-dialing settings.
+        Me.objRufnummer.cbBlockunterteilung.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAuto", 0))
+        Me.objRufnummer.rbBlockunterteilungSymmetrisch.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingSymAuto", 1))
+        Me.objRufnummer.nudBlockunterteilungZero.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingSymCountAuto", 1))
+        Me.objRufnummer.rbBlockunterteilungAsymmetrisch.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymAuto", 0))
+        Me.objRufnummer.nudBlockunterteilungOne.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount1Auto", 1))
+        Me.objRufnummer.nudBlockunterteilungTwo.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount2Auto", 0))
+        Me.objRufnummer.nudBlockunterteilungThree.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount3Auto", 0))
+        Me.objRufnummer.nudBlockunterteilungFour.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount4Auto", 0))
+        Me.objRufnummer.nudBlockunterteilungFive.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount5Auto", 0))
+        Me.objRufnummer.rbVonLinks.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingFromLeftAuto", 1))
+        Me.objRufnummer.rbVonRechts.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingFromRightAuto", 0))
+        Me.objRufnummer.cbDurchwahlEinfügen.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "DirectDialingAuto", 0))
+        Me.objRufnummer.cbDurchwahlPräfix.SelectedIndex = CInt(GetSetting("SmartTools", "OlFormatNumbers", "DirectDialingPrefixAuto", 0))
+        Me.objRufnummer.nudDurchwahlRechts.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "DirectDialingFromRightAuto", 1))
+
+
+        ' The key name is read exactly as spelled, ending in a zero. Another spelling would read a
+        ' different value and fall back to the default of 1.
+        Me.cbAdressinformationen.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "TrunkPrefixAddressInformationsAut0", 1))
+        Me.cbAktuellerStandort.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "TrunkPrefixCurrentLocationAuto", 1))
+        Me.cbCountry.SelectedItem = GetSetting("SmartTools", "OlFormatNumbers", "CurrentCountryAuto", "Deutschland")
+
+        Me.cbMinimaleNummernlänge.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "MinimumLengthAuto", 0))
+        Me.nudMinimaleNummernlänge.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "MinimumLengthCountAuto", 1))
+
+        Me.cbTrennzeichenBehalten.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "SeperatorAuto", 0))
+
+    End Sub
+
+#Region "Adresslog"
+    Private Sub initFaxLog()
+        Dim xmlRootNode As Xml.XmlNode
+        Dim contactNode As Xml.XmlNode
+        Dim faxNode As Xml.XmlNode
+        Dim logDataReader As System.IO.StreamReader
+        Dim strAttribute As Xml.XmlAttribute
+        Dim strLogEntry As String = ""
+        Dim logEntryArr As String()
+
+        Me.XMLDocumentFaxLog = New Xml.XmlDocument
+
+        xmlRootNode = Me.XMLDocumentFaxLog.CreateXmlDeclaration("1.0", "UTF-8", Nothing)
+        Me.XMLDocumentFaxLog.AppendChild(xmlRootNode)
+
+        ' xmlRootNode now holds the log element, which new contact nodes are appended to below.
+        ' The declaration must come first so that "/log" resolves.
+        xmlRootNode = Me.XMLDocumentFaxLog.CreateElement("log")
+        Me.XMLDocumentFaxLog.AppendChild(xmlRootNode)
+
+
+        If System.IO.File.Exists(Me.applicationPath & "Faxlog.dat") Then
+            logDataReader = New System.IO.StreamReader(Me.applicationPath & "Faxlog.dat")
+            Do While logDataReader.EndOfStream = False
+                contactNode = Nothing
+                strLogEntry = logDataReader.ReadLine()
+                logEntryArr = strLogEntry.Split(New String() {";"}, StringSplitOptions.None)
+
+
+                ' Lines for the same contact id are grouped under one contact node. Repeated
+                ' "from" values are not merged here, unlike in updateFaxXML.
+                contactNode = Me.XMLDocumentFaxLog.SelectSingleNode("/log/contact[@id='" & logEntryArr(0) & "']")
+
+                If contactNode Is Nothing Then
+                    contactNode = Me.XMLDocumentFaxLog.CreateElement("contact")
+                    strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("id")
+                    strAttribute.Value = logEntryArr(0)
+                    contactNode.Attributes.Append(strAttribute)
+                    xmlRootNode.AppendChild(contactNode)
+                End If
+
+                faxNode = Me.XMLDocumentFaxLog.CreateElement("faxnumber")
+
+                strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("from")
+                strAttribute.Value = logEntryArr(1)
+                faxNode.Attributes.Append(strAttribute)
+
+                strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("to")
+                strAttribute.Value = logEntryArr(2)
+                faxNode.Attributes.Append(strAttribute)
+
+                strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("prefix")
+                strAttribute.Value = logEntryArr(3)
+                faxNode.Attributes.Append(strAttribute)
+
+                contactNode.AppendChild(faxNode)
+
+            Loop
+            logDataReader.Close()
+            logDataReader = Nothing
+        End If
+
+    End Sub
+
+    Private Sub writeFaxLog()
+        ' Opened with append False, so the file is rewritten from the document each time. An empty
+        ' log leaves an empty file.
+        Dim easyLogDataWriter As New System.IO.StreamWriter(Me.applicationPath & "Faxlog.dat", False)
+        Dim nodesContacts As Xml.XmlNodeList
+        Dim nodesFaxes As Xml.XmlNodeList
+
+        nodesContacts = Me.XMLDocumentFaxLog.SelectNodes("/log/contact")
+
+        If nodesContacts.Count <> 0 Then
+            For idc As Integer = 0 To (nodesContacts.Count - 1)
+                nodesFaxes = Me.XMLDocumentFaxLog.SelectNodes("/log/contact[@id='" & nodesContacts(idc).Attributes(0).Value & "']/faxnumber")
+
+                For Each nfax As Xml.XmlNode In nodesFaxes
+                    ' Fax attributes are read by position (from, to, prefix), so the attribute
+                    ' order set in initFaxLog and updateFaxXML must stay the same. The trailing
+                    ' ";" gives five split parts on reload, of which only the first four are read.
+                    easyLogDataWriter.WriteLine(nodesContacts(idc).Attributes(0).Value & ";" & nfax.Attributes(0).Value & ";" & nfax.Attributes(1).Value & ";" & nfax.Attributes(2).Value & ";")
+                Next
+            Next
+        End If
+
+        easyLogDataWriter.Flush()
+        easyLogDataWriter.Close()
+        easyLogDataWriter = Nothing
+
+    End Sub
+
+    Private Sub updateFaxXML(ByVal contactId As String, ByVal fromId As Integer, ByVal toId As Integer, ByVal prefix As String)
+        Dim contactNode As Xml.XmlNode
+        Dim faxNode As Xml.XmlNode
+        Dim rootNode As Xml.XmlNode
+        Dim strAttribute As Xml.XmlAttribute
+
+        contactNode = Me.XMLDocumentFaxLog.SelectSingleNode("/log/contact[@id='" & contactId & "']")
+
+        If contactNode Is Nothing Then
+            rootNode = Me.XMLDocumentFaxLog.SelectSingleNode("/log")
+            contactNode = Me.XMLDocumentFaxLog.CreateElement("contact")
+            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("id")
+            strAttribute.Value = contactId
+            contactNode.Attributes.Append(strAttribute)
+            rootNode.AppendChild(contactNode)
+        End If
+
+        ' Each contact keeps at most one entry per "from" field. A repeated call overwrites "to"
+        ' and "prefix" and keeps the entry's position.
+        faxNode = Me.XMLDocumentFaxLog.SelectSingleNode("/log/contact[@id='" & contactId & "']/faxnumber[@from='" & fromId.ToString & "']")
+
+        If faxNode Is Nothing Then
+            faxNode = Me.XMLDocumentFaxLog.CreateElement("faxnumber")
+
+            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("from")
+            strAttribute.Value = CStr(fromId)
+            faxNode.Attributes.Append(strAttribute)
+
+            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("to")
+            strAttribute.Value = CStr(toId)
+            faxNode.Attributes.Append(strAttribute)
+
+            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("prefix")
+            strAttribute.Value = prefix
+            faxNode.Attributes.Append(strAttribute)
+
+            contactNode.AppendChild(faxNode)
+        Else
+            faxNode.Attributes(1).Value = CStr(toId)
+            faxNode.Attributes(2).Value = prefix
+        End If
+
+    End Sub
+
+#End Region
+
+#Region "Kontaktfunktionen"
+
+    Public Sub resetFaxNumber(ByRef folder As Outlook.Folder, ByRef objProgress As frmProgress)
+        Dim objContactItem As Outlook.ContactItem
+        Dim objFolder As Outlook.Folder
+
+        If Me.getContactsFromSubFolders = True Then
+
+            ' Subfolders are handled before this folder's items, and only those whose default
+            ' class is a contact class.
+            For Each objFolder In folder.Folders
+                If objFolder.DefaultMessageClass.StartsWith("IPM.Contact") Then
+                    Me.resetFaxNumber(objFolder, objProgress)
+                End If
+                ' Released only after the recursion, since the recursive call still uses the
+                ' folder.
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(objFolder)
+            Next
+
+        End If
+
+        For Each objItem As Object In folder.Items
+            ' Only contact items are changed and counted. Other items such as distribution lists
+            ' are skipped but still released.
+            If objItem.MessageClass.StartsWith("IPM.Contact") Then
+                objContactItem = objItem
+                Me.resetFaxNumber(objContactItem)
+                objItem = objContactItem
+                ' One step per contact, so the bar's maximum must count the contacts in the same
+                ' set of folders.
+                objProgress.progressBar.PerformStep()
+                objItem.Save()
+            End If
+
+            ' Each item is released during the loop, so a large folder does not keep every item
+            ' open in Outlook.
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(objItem)
+        Next
+
+    End Sub
+
+#End Region
+
+
+End Class
+End Namespace

@@ -17,7 +17,6 @@ Partial Public Class frmMainWindow
 
     'Applikation
 
-    Public Property CurrentField As String
 
 
     Public Sub MainWindow_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

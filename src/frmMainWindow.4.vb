@@ -24,7 +24,6 @@ Partial Public Class frmMainWindow
 
 #Region "Variable for field preview"
 
-    Public Property CurrentField As String
 
 #End Region
 

@@ -483,6 +483,44 @@ Partial Public Class frmMainWindow
             End If
         End If
     End Sub
+
+    ''' <summary>
+    ''' The Outlook names of the telephone fields, in the order of arrContactFields.
+    ''' </summary>
+    Private Shared ReadOnly contactFieldNames As String() = {"AssistantTelephoneNumber", "BusinessTelephoneNumber", "Business2TelephoneNumber", "BusinessFaxNumber",
+        "CallbackTelephoneNumber", "CarTelephoneNumber", "CompanyMainTelephoneNumber", "HomeTelephoneNumber", "Home2TelephoneNumber", "HomeFaxNumber", "ISDNNumber",
+        "MobileTelephoneNumber", "OtherTelephoneNumber", "OtherFaxNumber", "PagerNumber", "PrimaryTelephoneNumber", "RadioTelephoneNumber", "TelexNumber", "TTYTDDTelephoneNumber"}
+
+    Private Sub moveFaxBusiness(ByRef contact As Outlook.ContactItem)
+        moveFax(contact, 3, cbFaxGeschäftlich)
+    End Sub
+
+    Private Sub moveFaxHome(ByRef contact As Outlook.ContactItem)
+        moveFax(contact, 9, cbFaxPrivat)
+    End Sub
+
+    Private Sub moveFaxOther(ByRef contact As Outlook.ContactItem)
+        moveFax(contact, 13, cbWeiteresFax)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the fax number of the field faxIndex into the field chosen in target, empties the fax
+    ''' field and records the move for resetFaxNumber; with cbFaxVerschiebenNotizfeld ticked a line
+    ''' about it goes into the notes. An empty fax field is left alone. The caller saves.
+    ''' </summary>
+    Private Sub moveFax(ByRef contact As Outlook.ContactItem, ByVal faxIndex As Integer, ByVal target As ComboBox)
+        Dim targetIndex As Integer = arrContactFields.IndexOf(target.Text)
+        Dim faxNumber As String = CallByName(contact, contactFieldNames(faxIndex), CallType.Get) & ""
+        If targetIndex < 0 Or faxNumber = "" Then Exit Sub
+
+        CallByName(contact, contactFieldNames(targetIndex), CallType.Let, faxNumber)
+        CallByName(contact, contactFieldNames(faxIndex), CallType.Let, "")
+        updateFaxXML(contact.EntryID, faxIndex, targetIndex, "")
+
+        If cbFaxVerschiebenNotizfeld.Checked Then
+            contact.Body = contact.Body & If(String.IsNullOrEmpty(contact.Body), "", vbCrLf) & String.Format(My.Resources.AddInResources.txtFaxMoved, faxNumber, arrContactFields(faxIndex), arrContactFields(targetIndex))
+        End If
+    End Sub
 #End Region
 
 #Region "Enthaltene Funktionen"

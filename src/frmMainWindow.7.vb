@@ -10,10 +10,6 @@ Partial Public Class frmMainWindow
 
     'contact
 
-    ''' <summary>
-    ''' Name of the contact field being formatted, taken from arrContactFields.
-    ''' </summary>
-    Public Property CurrentField As String
 
     ''' <summary>
     ''' Appends one block to outputLog for the contact: a header with its FileAs and folder, then a

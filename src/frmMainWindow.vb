@@ -1,4 +1,5 @@
 Imports Microsoft.Office.Interop.Outlook
+Imports Outlook = Microsoft.Office.Interop.Outlook
 
 Namespace RenreDex
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
@@ -114,6 +115,57 @@ Partial Public Class frmMainWindow
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Called before the window loads. True is the folder mode: nothing is chosen until a folder
+    ''' is picked. False is the selection mode: the contact of the active inspector when Outlook's
+    ''' active window is a contact's inspector, else the contacts selected in the active explorer.
+    ''' Shows no message, since ProcessWrite calls it while a contact is being saved.
+    ''' </summary>
+    Public Sub MainWindow_Init(ByVal folderMode As Boolean)
+        Dim labelText As String = ""
+        Dim labelPath As String = ""
+
+        proceedCurrentFolder = False
+        proceedInspectorElement = False
+        proceedExplorerElement = False
+        contactsCount = 0
+        currContFolder = Nothing
+
+        If Not folderMode Then
+            Try
+                Dim inspector As Outlook.Inspector = TryCast(gobjOutlook.ActiveWindow(), Outlook.Inspector)
+                If inspector IsNot Nothing AndAlso inspector.CurrentItem.MessageClass.StartsWith("IPM.Contact") Then
+                    proceedInspectorElement = True
+                    contactsCount = 1
+                    labelText = inspector.CurrentItem.FileAs
+                    labelPath = inspector.CurrentItem.Parent.FolderPath
+                Else
+                    For Each item As Object In gobjOutlook.ActiveExplorer().Selection
+                        If item.MessageClass.StartsWith("IPM.Contact") Then
+                            contactsCount += 1
+                            labelText = item.Parent.Name
+                            labelPath = item.Parent.FolderPath
+                        End If
+                    Next
+                    proceedExplorerElement = contactsCount > 0
+                End If
+            Catch ex As Exception
+                gobjLogger.Error("! MainWindow_Init: ", ex)
+            End Try
+        End If
+
+        If contactsCount = 0 Then
+            resetContactsLabel()
+        Else
+            lblKontakte.Text = labelText & " (" & contactsCount.ToString("###,###,###") & " " & If(contactsCount = 1, My.Resources.AddInResources.txtContactLow, My.Resources.AddInResources.txtContactsLow) & ")"
+            lblKontakteFax.Text = lblKontakte.Text
+            lblKontakte.ForeColor = SystemColors.HotTrack
+            lblKontakteFax.ForeColor = SystemColors.HotTrack
+            ttForm.SetToolTip(lblKontakte, labelPath)
+            ttForm.SetToolTip(lblKontakteFax, labelPath)
+        End If
     End Sub
 
 End Class

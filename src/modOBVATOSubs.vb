@@ -244,6 +244,9 @@ Friend Module modOBVATOSubs
 
   Public Declare Function GetWindow Lib "user32" (ByVal hWnd As IntPtr, ByVal wCmd As Integer) As Integer
   Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hWnd As IntPtr, ByVal nIndex As Integer) As Integer
+  Public Const GWL_STYLE As Integer = -16
+  Public Const WS_HSCROLL As Integer = &H100000
+  Public Const WS_VSCROLL As Integer = &H200000
 
   Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Long) As Integer
   Public Delegate Sub dSchedMouseclickTimerProc()
@@ -918,6 +921,13 @@ WeiterSuchenAb:
     Catch ex As Exception
       GetApplicationVersion = -1
     End Try
+  End Function
+
+  ''' <summary>
+  ''' The add-in's ProgId, from AddinModule's ProgId attribute.
+  ''' </summary>
+  Public Function GetProgID() As String
+    Return CType(Attribute.GetCustomAttribute(GetType(AddinModule), GetType(ProgIdAttribute)), ProgIdAttribute).Value
   End Function
 
   Public Function GetApplicationName() As String

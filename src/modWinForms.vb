@@ -564,6 +564,50 @@ Module modWinForms
     '              blnSymFonts  - Determines whether symbol fonts are listed
     '
     '---------------------------------------------------------------------------
+    ''' <summary>
+    ''' The LOGFONT structure that Font.ToLogFont fills, as far as FontsToCombo reads it.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
+    Public Class LOGFONT
+        Public Enum FontCharSet As Byte
+            ANSI_CHARSET = 0
+            DEFAULT_CHARSET = 1
+            SYMBOL_CHARSET = 2
+        End Enum
+        Public lfHeight As Integer
+        Public lfWidth As Integer
+        Public lfEscapement As Integer
+        Public lfOrientation As Integer
+        Public lfWeight As Integer
+        Public lfItalic As Byte
+        Public lfUnderline As Byte
+        Public lfStrikeOut As Byte
+        Public lfCharSet As FontCharSet
+        Public lfOutPrecision As Byte
+        Public lfClipPrecision As Byte
+        Public lfQuality As Byte
+        Public lfPitchAndFamily As Byte
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=32)>
+        Public lfFaceName As String
+    End Class
+
+    ''' <summary>
+    ''' Fills an image list with the icons of a screen, in the order that screen expects. For
+    ''' frmTelephoneNumberFormats: additional text, split sign, brackets, country code, area code,
+    ''' call number. The icons are plain coloured placeholders.
+    ''' </summary>
+    Public Sub InitImageList(ByRef il As ImageList, ByVal strForm As String, ByVal blnClear As Boolean)
+        Dim colors As Color() = {Color.Gray, Color.SteelBlue, Color.DarkOrange, Color.SeaGreen, Color.Goldenrod, Color.IndianRed}
+        If blnClear Then il.Images.Clear()
+        For Each aColor As Color In colors
+            Dim bmp As New Bitmap(16, 16)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.FillEllipse(New SolidBrush(aColor), 2, 2, 12, 12)
+            End Using
+            il.Images.Add(bmp)
+        Next
+    End Sub
+
     Public Sub FontsToCombo(ByRef cl As Object, blnNormFonts As Boolean, blnSymFonts As Boolean)
         Dim objFont As Font
         Dim objLogFont As LOGFONT

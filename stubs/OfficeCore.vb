@@ -1,0 +1,17 @@
+' Stand-in for Microsoft.Office.Core (Office's shared library): the command bars that
+' modOutlokSubs' online/offline helpers use. Nothing on a job's path calls them.
+Namespace Microsoft.Office.Core
+  Public Class CommandBarControl
+    Public Property Enabled As Boolean
+    Public Property State As Integer
+    Public Sub Execute()
+    End Sub
+  End Class
+  Public Class CommandBars
+    Public Function FindControl(Optional ByVal type As Object = Nothing, Optional ByVal id As Object = Nothing, Optional ByVal tag As Object = Nothing, Optional ByVal visible As Object = Nothing) As CommandBarControl
+      Return Nothing
+    End Function
+    Public Sub ExecuteMso(ByVal idMso As String)
+    End Sub
+  End Class
+End Namespace

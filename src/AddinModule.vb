@@ -351,7 +351,7 @@ Partial Public Class AddinModule
 
     Finally
       If Not myExplorers Is Nothing Then
-        Marshal.ReleaseComObject(myExplorers)
+        If Marshal.IsComObject(myExplorers) Then Marshal.ReleaseComObject(myExplorers)
       End If
     End Try
 

@@ -38,12 +38,12 @@ Partial Public Class frmMainWindow
         ' Releasing the COM wrappers lets Outlook free the folder and item. Setting the fields to
         ' Nothing prevents later use of a released wrapper.
         If Not (currContFolder Is Nothing) Then
-            Marshal.ReleaseComObject(currContFolder)
+            If Marshal.IsComObject(currContFolder) Then Marshal.ReleaseComObject(currContFolder)
             currContFolder = Nothing
         End If
 
         If Not (currContItem Is Nothing) Then
-            Marshal.ReleaseComObject(currContItem)
+            If Marshal.IsComObject(currContItem) Then Marshal.ReleaseComObject(currContItem)
             currContItem = Nothing
         End If
 

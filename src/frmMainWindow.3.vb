@@ -373,18 +373,18 @@ Partial Public Class frmMainWindow
             progress = Nothing
 
             If [nameSpace] IsNot Nothing Then
-                Marshal.ReleaseComObject([nameSpace])
+                If Marshal.IsComObject([nameSpace]) Then Marshal.ReleaseComObject([nameSpace])
                 [nameSpace] = Nothing
             End If
 
             If currentFolder IsNot Nothing Then
-                Marshal.ReleaseComObject(currentFolder)
+                If Marshal.IsComObject(currentFolder) Then Marshal.ReleaseComObject(currentFolder)
                 currentFolder = Nothing
             End If
 
             ' currContFolder is not released here because the field keeps it.
             If destinFolder IsNot Nothing Then
-                Marshal.ReleaseComObject(destinFolder)
+                If Marshal.IsComObject(destinFolder) Then Marshal.ReleaseComObject(destinFolder)
                 destinFolder = Nothing
             End If
         End Try
@@ -467,7 +467,7 @@ Partial Public Class frmMainWindow
                             ' store.
                             item.Save()
                         End If
-                        Marshal.ReleaseComObject(item)
+                        If Marshal.IsComObject(item) Then Marshal.ReleaseComObject(item)
                     Next
                     'wenn's vom Inspektor ausgelöst wurde
                 ElseIf proceedInspectorElement = True Then
@@ -596,7 +596,7 @@ Partial Public Class frmMainWindow
                             progress.progressBar.PerformStep()
                             item.Save()
                         End If
-                        Marshal.ReleaseComObject(item)
+                        If Marshal.IsComObject(item) Then Marshal.ReleaseComObject(item)
                     Next
                     'wenn's vom Inspektor ausgelöst wurde
                 ElseIf proceedInspectorElement = True Then

@@ -138,7 +138,7 @@ Partial Public Class frmMainWindow
                             End If
                             ' Each item's COM reference is released inside the loop, so Outlook
                             ' does not hold every visited item until garbage collection.
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedElement)
+                            If System.Runtime.InteropServices.Marshal.IsComObject(selectedElement) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedElement)
                         Next
                     ElseIf proceedInspectorElement Then
                         If gobjOutlook.ActiveInspector.CurrentItem.MessageClass.StartsWith("IPM.Contact") Then
@@ -467,7 +467,7 @@ Partial Public Class frmMainWindow
                 If objSubFolder.DefaultMessageClass.StartsWith("IPM.Contact") Then
                     formatEveryNumber(objSubFolder, objProgress)
                 End If
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objSubFolder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objSubFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSubFolder)
             Next
         End If
         For Each item In folder.Items
@@ -478,7 +478,7 @@ Partial Public Class frmMainWindow
                 objProgress.progressBar.PerformStep()
                 item.Save()
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(item)
+            If System.Runtime.InteropServices.Marshal.IsComObject(item) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(item)
         Next
     End Sub
 

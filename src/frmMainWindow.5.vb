@@ -417,7 +417,7 @@ Partial Public Class frmMainWindow
 
                 ' Released after the recursive call has finished with it, whether or not it was a
                 ' contact folder. The reference must not be used after this.
-                Marshal.ReleaseComObject(subfolder)
+                If Marshal.IsComObject(subfolder) Then Marshal.ReleaseComObject(subfolder)
             Next subfolder
         End If
 
@@ -440,7 +440,7 @@ Partial Public Class frmMainWindow
 
             ' Each item's COM reference is released in every iteration instead of waiting for
             ' garbage collection.
-            Marshal.ReleaseComObject(currElement)
+            If Marshal.IsComObject(currElement) Then Marshal.ReleaseComObject(currElement)
         Next currElement
     End Sub
 

@@ -160,7 +160,7 @@ Partial Public Class frmMainWindow
                 End If
                 ' Each subfolder's COM wrapper is released once it has been searched, so Outlook
                 ' objects are not held open across large folder trees.
-                Runtime.InteropServices.Marshal.ReleaseComObject(subFolder)
+                If Runtime.InteropServices.Marshal.IsComObject(subFolder) Then Runtime.InteropServices.Marshal.ReleaseComObject(subFolder)
             Next
         End If
 
@@ -173,7 +173,7 @@ Partial Public Class frmMainWindow
             End If
             ' Each item is released once checked, so COM references do not pile up while iterating
             ' large folders.
-            Runtime.InteropServices.Marshal.ReleaseComObject(elem)
+            If Runtime.InteropServices.Marshal.IsComObject(elem) Then Runtime.InteropServices.Marshal.ReleaseComObject(elem)
         Next
         Return False
     End Function
@@ -198,7 +198,7 @@ Partial Public Class frmMainWindow
                         ' The first selected contact that yields a preview ends the loop.
                         If updatePreviewContact(elem) Then Exit For
                     End If
-                    Runtime.InteropServices.Marshal.ReleaseComObject(elem)
+                    If Runtime.InteropServices.Marshal.IsComObject(elem) Then Runtime.InteropServices.Marshal.ReleaseComObject(elem)
                 Next
 
             ElseIf proceedInspectorElement Then
@@ -228,7 +228,7 @@ Partial Public Class frmMainWindow
                     createPreviewFileFolder(subFolder)
                 End If
                 ' The subfolder is released after its whole subtree has been processed.
-                Runtime.InteropServices.Marshal.ReleaseComObject(subFolder)
+                If Runtime.InteropServices.Marshal.IsComObject(subFolder) Then Runtime.InteropServices.Marshal.ReleaseComObject(subFolder)
             Next
         End If
 
@@ -238,7 +238,7 @@ Partial Public Class frmMainWindow
                 createPreviewFileContact(elem)
             End If
             ' Items that are not contacts are released too, not just the ones that were passed on.
-            Runtime.InteropServices.Marshal.ReleaseComObject(elem)
+            If Runtime.InteropServices.Marshal.IsComObject(elem) Then Runtime.InteropServices.Marshal.ReleaseComObject(elem)
         Next
     End Sub
 

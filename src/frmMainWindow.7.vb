@@ -302,7 +302,7 @@ Partial Public Class frmMainWindow
                     End If
                     ' Every selected item is released inside the loop, contact or not, so its COM
                     ' reference is dropped at once instead of waiting for garbage collection.
-                    Marshal.ReleaseComObject(currObject)
+                    If Marshal.IsComObject(currObject) Then Marshal.ReleaseComObject(currObject)
                 Next
 
             ElseIf proceedInspectorElement = True Then

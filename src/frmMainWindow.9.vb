@@ -220,7 +220,7 @@ Partial Public Class frmMainWindow
                 End If
                 ' Released only after the recursion, since the recursive call still uses the
                 ' folder.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objFolder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objFolder)
             Next
 
         End If
@@ -240,7 +240,7 @@ Partial Public Class frmMainWindow
 
             ' Each item is released during the loop, so a large folder does not keep every item
             ' open in Outlook.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(objItem)
+            If System.Runtime.InteropServices.Marshal.IsComObject(objItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objItem)
         Next
 
     End Sub

@@ -15,3 +15,13 @@ Namespace Microsoft.Office.Core
     End Sub
   End Class
 End Namespace
+
+Namespace Microsoft.Office.Core
+  ''' <summary>An entry of the host's COMAddIns: the add-ins it has loaded.</summary>
+  Public Class COMAddIn
+    Public Property Description As String
+    Public Property ProgId As String
+    Public Property Connect As Boolean
+    Public Property [Object] As Object
+  End Class
+End Namespace

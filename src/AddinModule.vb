@@ -25,8 +25,8 @@ Partial Public Class AddinModule
     System.Windows.Forms.Application.EnableVisualStyles()
 
     ' Laden aktiver Sprache
-    CurrLang = CInt(GetSetting("DranoNia", "OlFormatNumbers", "CurrLang", "0"))
-    LangCode = GetSetting("DranoNia", "OlFormatNumbers", "LangCode", "de-DE")
+    CurrLang = CInt(GetSetting("SmartTools", "OlFormatNumbers", "CurrLang", "0"))
+    LangCode = GetSetting("SmartTools", "OlFormatNumbers", "LangCode", "de-DE")
 
     Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(LangCode)
 
@@ -74,7 +74,7 @@ Partial Public Class AddinModule
     gstrOffBitness = If(HostBitness = CType(0, ADXHostBitness), "/32", "/64") & " Bit"
 
 
-    strCurrLang = GetSetting("DranoNia", "OlFormatNumbers", "CurrLang", "0")
+    strCurrLang = GetSetting("SmartTools", "OlFormatNumbers", "CurrLang", "0")
     ' CInt throws on a non-numeric stored value. Nothing in this handler catches it.
     CurrLang = CInt(strCurrLang)
     GetTitleText()

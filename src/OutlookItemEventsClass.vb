@@ -110,7 +110,7 @@ Public Class OutlookItemEventsClass
             ' True is copied into the user setting so the check below passes.
             If Not Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers") Is Nothing Then
                 If Not Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("AutomaticFormatting") Is Nothing Then
-                    If Not Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("AutomaticFormatting") Then
+                    If Not CBool(Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("AutomaticFormatting")) Then
                         Exit Sub
                     End If
                     Call SaveSetting("SmartTools", "OlFormatNumbers", "AutomaticFormatting", True)

@@ -31,13 +31,13 @@ Public Class frmBenutzerVorwahl
     Private Sub tbBenutzerVorwahlVorwahl_TextChanged(sender As Object, e As EventArgs) Handles tbBenutzerVorwahlVorwahl.TextChanged
         ' Only digits are kept, because the code becomes the prefix attribute and a field of a
         ' semicolon-separated file line.
-        tbBenutzerVorwahlVorwahl.Text = Regex.Replace(tbBenutzerVorwahlVorwahl.Text, "[^0-9]", "")
+        If Regex.IsMatch(tbBenutzerVorwahlVorwahl.Text, "[^0-9]") Then tbBenutzerVorwahlVorwahl.Text = Regex.Replace(tbBenutzerVorwahlVorwahl.Text, "[^0-9]", "")
     End Sub
 
     Private Sub tbBenutzerVorwahlStadt_TextChanged(sender As Object, e As EventArgs) Handles tbBenutzerVorwahlStadt.TextChanged
         ' Semicolons are removed because they separate the fields in the data files. A city name
         ' containing one would shift the fields when the line is read back.
-        tbBenutzerVorwahlStadt.Text = Replace(tbBenutzerVorwahlStadt.Text, ";", "")
+        If tbBenutzerVorwahlStadt.Text.Contains(";") Then tbBenutzerVorwahlStadt.Text = Replace(tbBenutzerVorwahlStadt.Text, ";", "")
     End Sub
 
     Private Sub btnSpeichern_Click(sender As Object, e As EventArgs) Handles btnSpeichern.Click

@@ -46,7 +46,7 @@ Partial Public Class frmMainWindow
 
             ' SaveSetting writes under the current user's VB and VBA Program Settings, in the key
             ' DranoNia\OlFormatNumbers.
-            SaveSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto", datafieldList)
+            SaveSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", datafieldList)
             ' Konvertiere und speichere in Registry: Zielformat
             SaveSetting("DranoNia", "OlFormatNumbers", "TargetFormatAuto", CStr(cbZielformat.SelectedIndex))
 
@@ -97,7 +97,7 @@ Partial Public Class frmMainWindow
         Dim selectedFields As String = ""
 
         ' A default of "" means that no fields have been saved.
-        strDatafields = GetSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto", "")
+        strDatafields = GetSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", "")
 
         ' The policy value takes precedence here as well, matching what was saved.
         If Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers") IsNot Nothing Then
@@ -200,7 +200,7 @@ Partial Public Class frmMainWindow
     '''<summary>
     '''Aufruf der Startseite von DranoNia
     '''</summary>
-    Private Sub pbDranoNiaLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbDranoNiaLogo.Click
+    Private Sub pbDranoNiaLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSmartToolsLogo.Click
         ' Process.Start with a web address opens it in the system's default browser.
         Process.Start("http://www.vendor.example")
     End Sub
@@ -349,6 +349,44 @@ Partial Public Class frmMainWindow
     Private Sub cbAdressinformationen_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles cbAdressinformationen.CheckedChanged
 
+        updatePreview()
+    End Sub
+
+    Private Sub cbMinimaleNummernlänge_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles cbMinimaleNummernlänge.CheckedChanged
+
+        nudMinimaleNummernlänge.Enabled = cbMinimaleNummernlänge.Checked
+        updatePreview()
+    End Sub
+
+    Private Sub cbTrennzeichenBehalten_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles cbTrennzeichenBehalten.CheckedChanged
+
+        updatePreview()
+    End Sub
+
+    ''' <summary>
+    ''' The masks of the predefined target formats, in the order of cbZielformat's items 0 to 7.
+    ''' </summary>
+    Private Shared ReadOnly targetFormatMasks As String() = {"~ZT+~CC ~(~AC~) ~CN", "~ZT+~CC ~(~ZT0~)~AC ~CN", "~ZT+~CC ~AC ~CN", "~ZT+~CC-~AC-~CN",
+                                                             "~ZT00~CC ~AC ~CN", "~(~ZT0~AC~) ~CN", "~ZT0~AC ~CN", "~ZT0~AC~ZT/~CN"}
+
+    ''' <summary>
+    ''' Items 0 to 7 take their predefined mask. Item 8 opens the editor for a user-defined format,
+    ''' but not while the window loads its settings (Startup) or formats hidden for automatic
+    ''' formatting: loadDefault and loadAutomatic read the stored mask themselves.
+    ''' </summary>
+    Private Sub cbZielformat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles cbZielformat.SelectedIndexChanged
+
+        If cbZielformat.SelectedIndex >= 0 And cbZielformat.SelectedIndex < 8 Then
+            telephoneNumberMask = targetFormatMasks(cbZielformat.SelectedIndex)
+        ElseIf cbZielformat.SelectedIndex = 8 And Not Startup And Me.Visible Then
+            Using objTelephoneNumberFormats As New frmTelephoneNumberFormats
+                objTelephoneNumberFormats.InitDialog(If(telephoneNumberMask = "", "~ZT+~CC ~(~AC~) ~CN", telephoneNumberMask), currentCountryCode, currentAreaCode, currentCallNumber)
+                If objTelephoneNumberFormats.ShowDialog(Me) = DialogResult.OK Then telephoneNumberMask = objTelephoneNumberFormats.GetMask()
+            End Using
+        End If
         updatePreview()
     End Sub
 

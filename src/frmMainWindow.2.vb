@@ -165,25 +165,25 @@ Partial Public Class frmMainWindow
 
         Call GetCurrentLocation()
         ' Falls back to "Deutschland" when no country has been stored.
-        cbCountry.SelectedItem = GetSetting("SmartTools", "OlFormatNumbers", "CurrentCountry", "Deutschland")
+        cbCountry.SelectedItem = GetSetting("DranoNia", "OlFormatNumbers", "CurrentCountry", "Deutschland")
 
 
         ' Policy values under HKCU\Software\Policies override user choices and are applied after
         ' loadDefault so they win. If DataFields is set, the button stays usable only when
         ' DataFieldsEditable permits it; a missing DataFieldsEditable locks it.
-        If Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers") IsNot Nothing Then
-            If Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFields") IsNot Nothing Then
-                If Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFieldsEditable") IsNot Nothing Then
-                    btnDatenfelder.Enabled = Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFieldsEditable")
+        If Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers") IsNot Nothing Then
+            If Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFields") IsNot Nothing Then
+                If Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFieldsEditable") IsNot Nothing Then
+                    btnDatenfelder.Enabled = Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFieldsEditable")
                 Else
                     btnDatenfelder.Enabled = False
                 End If
             End If
         End If
 
-        If Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers") IsNot Nothing Then
+        If Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers") IsNot Nothing Then
             ' Any UserDefinedPrefixes value disables the button, whatever the value is.
-            If Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("UserDefinedPrefixes") IsNot Nothing Then
+            If Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("UserDefinedPrefixes") IsNot Nothing Then
                 btnBenutzerVorwahlen.Enabled = False
             End If
         End If

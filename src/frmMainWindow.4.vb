@@ -56,7 +56,7 @@ Partial Public Class frmMainWindow
         End If
 
         ' StandardWerte setzen
-        SaveSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto", telephoneDataFieldsValue)
+        SaveSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", telephoneDataFieldsValue)
         SaveSetting("DranoNia", "OlFormatNumbers", "TargetFormatAuto", CType(cbZielformat.SelectedIndex, String))
         ' The mask is written only for format index 8. For any other format, a previously stored
         ' mask stays as it was.

@@ -597,7 +597,7 @@ Partial Public Class frmMainWindow
             ' Read from the VB registry settings store under "SmartTools" / "OlFormatNumbers".
             ' "Deutschland" is used when nothing is stored. The value only leads to a code if it
             ' matches a value in mapCountries.
-            selectedCountry = GetSetting("SmartTools", "OlFormatNumbers", "CurrentCountry", "Deutschland")
+            selectedCountry = GetSetting("DranoNia", "OlFormatNumbers", "CurrentCountry", "Deutschland")
         End If
 
         'Landesvorwahl am Anfang der Nummer suchen und abschneiden

@@ -90,7 +90,7 @@ Partial Public Class frmMainWindow
         SaveSetting("DranoNia", "OlFormatNumbers", "MinimumLength", cbMinimaleNummernlänge.Checked)
         SaveSetting("DranoNia", "OlFormatNumbers", "MinimumLengthCount", nudMinimaleNummernlänge.Value)
         SaveSetting("DranoNia", "OlFormatNumbers", "Seperator", cbTrennzeichenBehalten.Checked)
-        SaveSetting("DranoNia", "OlFormatNumbers", "AutomaticFormatting", cbAutomatischeFormatierung.Checked)
+        SaveSetting("SmartTools", "OlFormatNumbers", "AutomaticFormatting", cbAutomatischeFormatierung.Checked)
         SaveSetting("DranoNia", "OlFormatNumbers", "HideFaxnumbers", rbFaxnummerAusblenden.Checked)
         SaveSetting("DranoNia", "OlFormatNumbers", "HideFaxnumbersPrefix", tbPräfix.Text)
         SaveSetting("DranoNia", "OlFormatNumbers", "HideFaxnumbersBusiness", cbFaxGes.Checked)
@@ -173,7 +173,7 @@ Partial Public Class frmMainWindow
         cbTrennzeichenBehalten.Checked = GetSetting("DranoNia", "OlFormatNumbers", "Seperator", 0)
 
         'Automatische Formatierung aktivieren
-        cbAutomatischeFormatierung.Checked = GetSetting("DranoNia", "OlFormatNumbers", "AutomaticFormatting", 0)
+        cbAutomatischeFormatierung.Checked = GetSetting("SmartTools", "OlFormatNumbers", "AutomaticFormatting", 0)
 
         'Faxnummern
         rbFaxnummerAusblenden.Checked = GetSetting("DranoNia", "OlFormatNumbers", "HideFaxnumbers", 0)

@@ -7,13 +7,13 @@ Partial Public Class frmMainWindow
     Public Sub loadAutomatic()
         Dim strArray As String = ""
 
-        strArray = GetSetting("SmartTools", "OlFormatNumbers", "TelephonDatafieldsAuto", "")
+        strArray = GetSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", "")
 
         ' A policy value under HKCU\Software\Policies overrides the user's own saved data field
         ' list, so an administrator can fix the fields.
-        If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers") IsNot Nothing Then
-            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFields") IsNot Nothing Then
-                strArray = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\SmartTools\OlFormatNumbers").GetValue("DataFields"))
+        If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers") IsNot Nothing Then
+            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFields") IsNot Nothing Then
+                strArray = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFields"))
             End If
         End If
 
@@ -28,41 +28,39 @@ Partial Public Class frmMainWindow
 
         End If
 
-        Me.cbZielformat.SelectedIndex = CInt(GetSetting("SmartTools", "OlFormatNumbers", "TargetFormatAuto", 0))
+        Me.cbZielformat.SelectedIndex = CInt(GetSetting("DranoNia", "OlFormatNumbers", "TargetFormatAuto", 0))
 
         ' Only target format 8 uses a mask, with this default when none is stored.
         If Me.cbZielformat.SelectedIndex = 8 Then
-            Me.telephoneNumberMask = GetSetting("SmartTools", "OlFormatNumbers", "TargetFormatAutoMask", "~ZT+~CC ~(~AC~) ~CN")
+            Me.telephoneNumberMask = GetSetting("DranoNia", "OlFormatNumbers", "TargetFormatAutoMask", "~ZT+~CC ~(~AC~) ~CN")
         End If
 
         ' objRufnummer must exist before this call, because its controls receive the
         ' block-dividing and direct-dialing settings.
-        Me.objRufnummer.cbBlockunterteilung.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAuto", 0))
-        Me.objRufnummer.rbBlockunterteilungSymmetrisch.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingSymAuto", 1))
-        Me.objRufnummer.nudBlockunterteilungZero.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingSymCountAuto", 1))
-        Me.objRufnummer.rbBlockunterteilungAsymmetrisch.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymAuto", 0))
-        Me.objRufnummer.nudBlockunterteilungOne.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount1Auto", 1))
-        Me.objRufnummer.nudBlockunterteilungTwo.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount2Auto", 0))
-        Me.objRufnummer.nudBlockunterteilungThree.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount3Auto", 0))
-        Me.objRufnummer.nudBlockunterteilungFour.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount4Auto", 0))
-        Me.objRufnummer.nudBlockunterteilungFive.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingAsymCount5Auto", 0))
-        Me.objRufnummer.rbVonLinks.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingFromLeftAuto", 1))
-        Me.objRufnummer.rbVonRechts.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "BlockDividingFromRightAuto", 0))
-        Me.objRufnummer.cbDurchwahlEinfügen.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "DirectDialingAuto", 0))
-        Me.objRufnummer.cbDurchwahlPräfix.SelectedIndex = CInt(GetSetting("SmartTools", "OlFormatNumbers", "DirectDialingPrefixAuto", 0))
-        Me.objRufnummer.nudDurchwahlRechts.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "DirectDialingFromRightAuto", 1))
+        Me.objRufnummer.cbBlockunterteilung.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAuto", 0))
+        Me.objRufnummer.rbBlockunterteilungSymmetrisch.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingSymAuto", 1))
+        Me.objRufnummer.nudBlockunterteilungZero.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingSymCountAuto", 1))
+        Me.objRufnummer.rbBlockunterteilungAsymmetrisch.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAsymAuto", 0))
+        Me.objRufnummer.nudBlockunterteilungOne.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAsymCount1Auto", 1))
+        Me.objRufnummer.nudBlockunterteilungTwo.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAsymCount2Auto", 0))
+        Me.objRufnummer.nudBlockunterteilungThree.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAsymCount3Auto", 0))
+        Me.objRufnummer.nudBlockunterteilungFour.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAsymCount4Auto", 0))
+        Me.objRufnummer.nudBlockunterteilungFive.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingAsymCount5Auto", 0))
+        Me.objRufnummer.rbVonLinks.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingFromLeftAuto", 1))
+        Me.objRufnummer.rbVonRechts.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "BlockDividingFromRightAuto", 0))
+        Me.objRufnummer.cbDurchwahlEinfügen.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "DirectDialingAuto", 0))
+        Me.objRufnummer.cbDurchwahlPräfix.SelectedIndex = CInt(GetSetting("DranoNia", "OlFormatNumbers", "DirectDialingPrefixAuto", 0))
+        Me.objRufnummer.nudDurchwahlRechts.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "DirectDialingFromRightAuto", 1))
 
 
-        ' The key name is read exactly as spelled, ending in a zero. Another spelling would read a
-        ' different value and fall back to the default of 1.
-        Me.cbAdressinformationen.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "TrunkPrefixAddressInformationsAut0", 1))
-        Me.cbAktuellerStandort.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "TrunkPrefixCurrentLocationAuto", 1))
-        Me.cbCountry.SelectedItem = GetSetting("SmartTools", "OlFormatNumbers", "CurrentCountryAuto", "Deutschland")
+        Me.cbAdressinformationen.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "TrunkPrefixAddressInformationsAuto", 1))
+        Me.cbAktuellerStandort.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "TrunkPrefixCurrentLocationAuto", 1))
+        Me.cbCountry.SelectedItem = GetSetting("DranoNia", "OlFormatNumbers", "CurrentCountryAuto", "Deutschland")
 
-        Me.cbMinimaleNummernlänge.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "MinimumLengthAuto", 0))
-        Me.nudMinimaleNummernlänge.Value = CDec(GetSetting("SmartTools", "OlFormatNumbers", "MinimumLengthCountAuto", 1))
+        Me.cbMinimaleNummernlänge.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "MinimumLengthAuto", 0))
+        Me.nudMinimaleNummernlänge.Value = CDec(GetSetting("DranoNia", "OlFormatNumbers", "MinimumLengthCountAuto", 1))
 
-        Me.cbTrennzeichenBehalten.Checked = CBool(GetSetting("SmartTools", "OlFormatNumbers", "SeperatorAuto", 0))
+        Me.cbTrennzeichenBehalten.Checked = CBool(GetSetting("DranoNia", "OlFormatNumbers", "SeperatorAuto", 0))
 
     End Sub
 

@@ -632,9 +632,12 @@ Namespace Microsoft.Office.Interop.Outlook
       Controls.Add(CancelButton2)
       AcceptButton = OkButton
       CancelButton = CancelButton2
+      AddHandler Tree.AfterSelect, Sub(s, e) chosen = CType(e.Node.Tag, MAPIFolder)
       AddNodes(Tree.Nodes, store.Folders(), initial)
       Tree.ExpandAll()
     End Sub
+
+    Private chosen As MAPIFolder
 
     Private Sub AddNodes(ByVal nodes As System.Windows.Forms.TreeNodeCollection, ByVal folders As Folders, ByVal initial As MAPIFolder)
       For Each f As Folder In folders
@@ -647,8 +650,8 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Shared Function Pick(ByVal store As Store, ByVal initial As MAPIFolder, ByVal caption As String) As MAPIFolder
       Using dlg As New FolderPicker(store, initial, caption)
-        If dlg.ShowDialog() <> System.Windows.Forms.DialogResult.OK OrElse dlg.Tree.SelectedNode Is Nothing Then Return Nothing
-        Return CType(dlg.Tree.SelectedNode.Tag, MAPIFolder)
+        If dlg.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return Nothing
+        Return dlg.chosen
       End Using
     End Function
   End Class

@@ -246,6 +246,33 @@ Partial Public Class frmMainWindow
     End Sub
 
     ''' <summary>
+    ''' The prefix and the fax fields to hide can be changed only while hiding is chosen and
+    ''' possible.
+    ''' </summary>
+    Private Sub rbFaxnummerAusblenden_CheckedChanged(sender As Object, e As EventArgs) Handles rbFaxnummerAusblenden.CheckedChanged, rbFaxnummerAusblenden.EnabledChanged
+        Dim hide As Boolean = rbFaxnummerAusblenden.Checked And rbFaxnummerAusblenden.Enabled
+        lblPräfix.Enabled = hide
+        tbPräfix.Enabled = hide
+        cbFaxGes.Enabled = hide
+        cbFaxPriv.Enabled = hide
+        cbWeiteres.Enabled = hide
+    End Sub
+
+    ''' <summary>
+    ''' The target fields of the move can be changed only while moving is chosen and possible.
+    ''' </summary>
+    Private Sub rbFaxnummerVerschieben_CheckedChanged(sender As Object, e As EventArgs) Handles rbFaxnummerVerschieben.CheckedChanged, rbFaxnummerVerschieben.EnabledChanged
+        Dim move As Boolean = rbFaxnummerVerschieben.Checked And rbFaxnummerVerschieben.Enabled
+        lblFaxGeschäftlich.Enabled = move
+        cbFaxGeschäftlich.Enabled = move
+        lblFaxPrivat.Enabled = move
+        cbFaxPrivat.Enabled = move
+        lblWeiteresFax.Enabled = move
+        cbWeiteresFax.Enabled = move
+        cbFaxVerschiebenNotizfeld.Enabled = move
+    End Sub
+
+    ''' <summary>
     ''' Switches the thread and application cultures, then closes with Retry so the caller reopens
     ''' the window with its text in the new language.
     ''' </summary>

@@ -97,11 +97,11 @@ Partial Public Class frmMainWindow
         SaveSetting("DranoNia", "OlFormatNumbers", "HideFaxnumbersPrivate", cbFaxPriv.Checked)
         SaveSetting("DranoNia", "OlFormatNumbers", "HideFaxnumbersOther", cbWeiteres.Checked)
         SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbers", rbFaxnummerVerschieben.Checked)
-        ' SelectedItem.ToString needs a selection in each fax combo box. The text is stored rather
-        ' than the index, and loadDefault matches it back by text.
-        SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersBusiness", cbFaxGeschäftlich.SelectedItem.ToString)
-        SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersPrivate", cbFaxPrivat.SelectedItem.ToString)
-        SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersOther", cbWeiteresFax.SelectedItem.ToString)
+        ' The text is stored rather than the index, and loadDefault matches it back by text; a
+        ' fax combo box may have no selection.
+        SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersBusiness", cbFaxGeschäftlich.Text)
+        SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersPrivate", cbFaxPrivat.Text)
+        SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersOther", cbWeiteresFax.Text)
         SaveSetting("DranoNia", "OlFormatNumbers", "MoveFaxnumbersProtocol", cbFaxVerschiebenNotizfeld.Checked)
     End Sub
 

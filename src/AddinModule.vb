@@ -82,6 +82,10 @@ Partial Public Class AddinModule
 
     gobjLogger.Info("Startup: " & My.Application.Info.ProductName & ", " & My.Application.Info.Version.ToString)
 
+    ' Update check: the update source is a setting; the log level follows the detailed log switch.
+    gobjAutoUpdate = New SmartTools.AutoUpdate.Controller.ServerClient(txtProdCodeUpd, My.Application.Info.Version, GetSetting("SmartTools", "OlFormatNumbers", "UpdateSource", ""), AppDataPath() & "UpdateLOG.txt")
+    gobjAutoUpdate.Logger.Level = gobjLogger.Level
+
     ' Only for host versions above 12 is the legacy command bar kept out of the ribbon UI.
     If GetApplicationVersion() > 12 Then
       Me.adxOBVATOCommandBarOld.UseForRibbon = False

@@ -16,6 +16,9 @@ Public Module TestDriver
             End Try
         Next
         SaveSetting("DranoNia", "OlFormatNumbers", "CurrentCountry", "Deutschland")
+        CurrLang = 0
+        LangCode = "de-DE"
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo(LangCode)
     End Sub
 
     ''' <summary>The main window as the ribbon opens it (shown, but not modal).</summary>

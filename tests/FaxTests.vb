@@ -24,25 +24,25 @@ Public Class FaxTests
     Public Sub HidingPutsThePrefixInFrontAndRestoringTakesItOff()
         ResetSettings()
         Dim host = HostTests.StartHost()
-        Using window = OpenFaxTab(host, "Kontakte")
-            window.rbFaxnummerAusblenden.Checked = True
-            Assert.True(window.tbPräfix.Enabled)
-            Assert.False(window.cbFaxGeschäftlich.Enabled)
-            window.tbPräfix.Text = "#"
-            window.cbFaxGes.Checked = True
-            Using driver As New DialogDriver(ClickButton("OK"))
-                window.btnAuswahlVerbergen.PerformClick()
-                Assert.Contains("Pro-Version", driver.Seen.Single())
-            End Using
-            Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
-
-            Run(window, restore:=False)
-            Assert.Equal("#089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
-            Assert.Equal("#0711 123456-99", HostTests.Contact(host, "Beispiel GmbH").BusinessFaxNumber)
-            Assert.Equal("0221 998877", HostTests.Contact(host, "Schmidt, Eva").HomeFaxNumber)
-            Run(window, restore:=True)
-            Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
+        Dim window = OpenFaxTab(host, "Kontakte")
+        window.rbFaxnummerAusblenden.Checked = True
+        Assert.True(window.tbPräfix.Enabled)
+        Assert.False(window.cbFaxGeschäftlich.Enabled)
+        window.tbPräfix.Text = "#"
+        window.cbFaxGes.Checked = True
+        Using driver As New DialogDriver(ClickButton("OK"))
+            window.btnAuswahlVerbergen.PerformClick()
+            Assert.Contains("Pro-Version", driver.Seen.Single())
         End Using
+        Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
+
+        Run(window, restore:=False)
+        Assert.Equal("#089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
+        Assert.Equal("#0711 123456-99", HostTests.Contact(host, "Beispiel GmbH").BusinessFaxNumber)
+        Assert.Equal("0221 998877", HostTests.Contact(host, "Schmidt, Eva").HomeFaxNumber)
+        Run(window, restore:=True)
+        Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
+        window.Close()
         host.Shutdown()
     End Sub
 
@@ -66,9 +66,9 @@ Public Class FaxTests
         window.Close()
 
         ' The next window reads the fax log that this one wrote when it closed.
-        Using reopened = OpenFaxTab(host, "Kontakte")
-            Run(reopened, restore:=True)
-        End Using
+        Dim reopened = OpenFaxTab(host, "Kontakte")
+        Run(reopened, restore:=True)
+        reopened.Close()
         mueller = HostTests.Contact(host, "Müller, Hans")
         Assert.Equal("089 1234568", mueller.BusinessFaxNumber)
         Assert.Equal("", mueller.OtherTelephoneNumber)

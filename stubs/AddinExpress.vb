@@ -79,8 +79,6 @@ Namespace AddinExpress.MSO
     Public Property ImageList As ImageList
     Public Property ImageTransparentColor As System.Drawing.Color
     Public Property Ribbons As ADXRibbons
-    Public Property Visible As Boolean = True
-    Public Property Enabled As Boolean = True
     Public Property Temporary As Boolean
     Public Property UpdateCounter As Integer
     Public ReadOnly Property Controls As New List(Of ADXControlBase)

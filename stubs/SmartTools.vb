@@ -69,12 +69,6 @@ Namespace SmartTools.AutoUpdate.Controller
       _timer.Start()
     End Sub
 
-    Public ReadOnly Property Automatic As Boolean
-      Get
-        Return _timer.Enabled
-      End Get
-    End Property
-
     Public Sub StopAutomatic()
       _timer.Stop()
       Logger.Info("Automatic update check stopped")

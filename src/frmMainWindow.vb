@@ -124,8 +124,7 @@ Partial Public Class frmMainWindow
     ''' Shows no message, since ProcessWrite calls it while a contact is being saved.
     ''' </summary>
     Public Sub MainWindow_Init(ByVal folderMode As Boolean)
-        Dim labelText As String = ""
-        Dim labelPath As String = ""
+        Dim folder As Outlook.Folder = Nothing
 
         proceedCurrentFolder = False
         proceedInspectorElement = False
@@ -139,14 +138,12 @@ Partial Public Class frmMainWindow
                 If inspector IsNot Nothing AndAlso inspector.CurrentItem.MessageClass.StartsWith("IPM.Contact") Then
                     proceedInspectorElement = True
                     contactsCount = 1
-                    labelText = inspector.CurrentItem.FileAs
-                    labelPath = inspector.CurrentItem.Parent.FolderPath
+                    folder = inspector.CurrentItem.Parent
                 Else
                     For Each item As Object In gobjOutlook.ActiveExplorer().Selection
                         If item.MessageClass.StartsWith("IPM.Contact") Then
                             contactsCount += 1
-                            labelText = item.Parent.Name
-                            labelPath = item.Parent.FolderPath
+                            folder = item.Parent
                         End If
                     Next
                     proceedExplorerElement = contactsCount > 0
@@ -159,12 +156,7 @@ Partial Public Class frmMainWindow
         If contactsCount = 0 Then
             resetContactsLabel()
         Else
-            lblKontakte.Text = labelText & " (" & contactsCount.ToString("###,###,###") & " " & If(contactsCount = 1, My.Resources.AddInResources.txtContactLow, My.Resources.AddInResources.txtContactsLow) & ")"
-            lblKontakteFax.Text = lblKontakte.Text
-            lblKontakte.ForeColor = SystemColors.HotTrack
-            lblKontakteFax.ForeColor = SystemColors.HotTrack
-            ttForm.SetToolTip(lblKontakte, labelPath)
-            ttForm.SetToolTip(lblKontakteFax, labelPath)
+            setContactsLabel(folder, " (" & contactsCount.ToString("###,###,###") & " " & If(contactsCount = 1, My.Resources.AddInResources.txtContactLow, My.Resources.AddInResources.txtContactsLow) & ")")
         End If
     End Sub
 

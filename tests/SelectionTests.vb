@@ -29,7 +29,7 @@ Public Class SelectionTests
         Dim inspector As New Outlook.Inspector With {.CurrentItem = HostTests.Contact(host, "Weber, Karl")}
         host.Application.ActiveWindowValue = inspector
         host.Application.ActiveInspectorValue = inspector
-        Assert.Equal("Weber, Karl (1 Kontakt) / +49 40 345678", ContextMenuWindowLabel(host))
+        Assert.Equal("Vereinskontakte (1 Kontakt) / +49 40 345678", ContextMenuWindowLabel(host))
         host.Shutdown()
     End Sub
 

@@ -506,12 +506,13 @@ Partial Public Class frmMainWindow
     ''' <summary>
     ''' Moves the fax number of the field faxIndex into the field chosen in target, empties the fax
     ''' field and records the move for resetFaxNumber; with cbFaxVerschiebenNotizfeld ticked a line
-    ''' about it goes into the notes. An empty fax field is left alone. The caller saves.
+    ''' about it goes into the notes. An empty fax field, or one whose target is itself, is left alone.
+    ''' The caller saves.
     ''' </summary>
     Private Sub moveFax(ByRef contact As Outlook.ContactItem, ByVal faxIndex As Integer, ByVal target As ComboBox)
         Dim targetIndex As Integer = arrContactFields.IndexOf(target.Text)
         Dim faxNumber As String = CallByName(contact, contactFieldNames(faxIndex), CallType.Get) & ""
-        If targetIndex < 0 Or faxNumber = "" Then Exit Sub
+        If targetIndex < 0 Or targetIndex = faxIndex Or faxNumber = "" Then Exit Sub
 
         CallByName(contact, contactFieldNames(targetIndex), CallType.Let, faxNumber)
         CallByName(contact, contactFieldNames(faxIndex), CallType.Let, "")

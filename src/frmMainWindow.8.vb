@@ -28,7 +28,7 @@ Partial Public Class frmMainWindow
             ElseIf arrSelectedDatafields.Count = 1 Then
                 lblNummernAuswahl.Text = objSelectDatafieldWindow.clbDatafields.Items(arrSelectedDatafields(0)).ToString
                 lblNummernAuswahl.ForeColor = SystemColors.HotTrack
-                ttForm.SetToolTip(lblNummernAuswahl, CStr(arrSelectedDatafields(0)))
+                ttForm.SetToolTip(lblNummernAuswahl, lblNummernAuswahl.Text)
             Else
                 lblNummernAuswahl.Text = arrSelectedDatafields.Count.ToString & " " & My.Resources.AddInResources.txtSelectedDatafields
                 lblNummernAuswahl.ForeColor = SystemColors.HotTrack

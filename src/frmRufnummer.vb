@@ -90,11 +90,11 @@ Public Class frmRufnummer
         refMainWindow.updatePreview()
     End Sub
 
-    Private Sub rbBlockunterteilungSymmetrisch_Click(sender As Object, e As EventArgs)
+    Private Sub rbBlockunterteilungSymmetrisch_Click(sender As Object, e As EventArgs) Handles rbBlockunterteilungSymmetrisch.Click
         refMainWindow.updatePreview()
     End Sub
 
-    Private Sub rbBlockunterteilungAsymmetrisch_Click(sender As Object, e As EventArgs)
+    Private Sub rbBlockunterteilungAsymmetrisch_Click(sender As Object, e As EventArgs) Handles rbBlockunterteilungAsymmetrisch.Click
         refMainWindow.updatePreview()
     End Sub
 

@@ -1665,7 +1665,7 @@ WeiterSuchenAb:
       _fileFound = dir.GetFiles(searchPattern)
       If _fileFound.Length > 0 Then
         For Each fi As FileInfo In _fileFound
-          If filePath.ToLower = fi.FullName.ToLower Then Return True
+          If Path.GetFileName(filePath).ToLower = fi.Name.ToLower Then Return True
         Next
       End If
       Return False

@@ -77,6 +77,19 @@ Public Class FaxTests
     End Sub
 
     <Fact>
+    Public Sub FaxMovedOntoItsOwnFieldKeepsItsNumber()
+        ResetSettings()
+        Dim host = HostTests.StartHost()
+        Dim window = OpenFaxTab(host, "Kontakte")
+        window.rbFaxnummerVerschieben.Checked = True
+        window.cbFaxGeschäftlich.SelectedItem = "Fax geschäftlich"
+        Run(window, restore:=False)
+        Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
+        window.Close()
+        host.Shutdown()
+    End Sub
+
+    <Fact>
     Public Sub TheWindowClosesAfterAnyChoiceOfTheFaxFields()
         ResetSettings()
         For Each choice In {({1, 2, 2}), ({2, 1, 5}), ({5, 5, 1})}

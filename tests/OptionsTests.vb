@@ -41,6 +41,11 @@ Public Class OptionsTests
             Assert.Equal(SmartTools.Logging.Logger.LoggingLevel.Debug, gobjLogger.Level)
 
             gobjLogger.Info("Eintrag")
+            Using driver As New DialogDriver(ClickButton("Nein"))
+                options.btnLOGDelete.PerformClick()
+                Assert.Contains("LOG-Datei wirklich löschen?", driver.Seen.Single())
+            End Using
+            Assert.Contains("Eintrag", IO.File.ReadAllText(gobjLogger.FilePath))
             Using driver As New DialogDriver(ClickButton("Ja"))
                 options.btnLOGDelete.PerformClick()
             End Using

@@ -201,8 +201,8 @@ Partial Public Class frmMainWindow
     '''Aufruf der Startseite von DranoNia
     '''</summary>
     Private Sub pbDranoNiaLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSmartToolsLogo.Click
-        ' Process.Start with a web address opens it in the system's default browser.
-        Process.Start("http://www.vendor.example")
+        ' runURL opens the web address in the system's default browser.
+        runURL("http://www.vendor.example")
     End Sub
 
     ''' <summary>

@@ -499,7 +499,7 @@ Partial Public Class frmMainWindow
             End Using
 
             ' Opens the log with the program the shell associates with .txt files.
-            Process.Start(applicationPath & outputFile)
+            runURL(applicationPath & outputFile)
 
             IsPreview = True
         End Try

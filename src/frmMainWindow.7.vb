@@ -322,9 +322,9 @@ Partial Public Class frmMainWindow
         End Using
 
         ' The Using block has closed and flushed the file before this line, so the program that
-        ' opens it sees the complete text. A path passed to Process.Start opens in the program
+        ' opens it sees the complete text. runURL opens the path in the program
         ' associated with .txt.
-        Process.Start(applicationPath + "FormatNumbersPreview.txt")
+        runURL(applicationPath + "FormatNumbersPreview.txt")
 
     End Sub
 

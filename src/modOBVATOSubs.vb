@@ -1090,6 +1090,12 @@ WeiterSuchenAb:
       .UseShellExecute = True
     End With
     Dim proc As Process = Process.Start(p)
+    ' Mono's shell execute no longer hands a document or an address to xdg-open, so this does,
+    ' with a local path in "/" form, as MONO_IOMAP does not reach other programs.
+    If Err.Number <> 0 AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+      Err.Clear()
+      proc = Process.Start("xdg-open", """" & If(File.Exists(strURL), strURL.Replace("\", "/"), strURL) & """")
+    End If
     If Err.Number Then
       If DoSounds Then Beep()
       MsgBox("Fehler beim Aufruf von '" & strURL & "': " & Err.Description, MsgBoxStyle.Exclamation, txtTitel)

@@ -291,7 +291,7 @@ Partial Public Class ucCommonOptions
     If Not FileExists(gobjLogger.FilePath) Then
       MsgBoxError(IIf(CurrLang = 0, "LOG-Datei nicht gefunden...", "LOG file not found..."), "", "", False)
     Else
-      Call System.Diagnostics.Process.Start(gobjLogger.FilePath)
+      runURL(gobjLogger.FilePath)
     End If
   End Sub
   '

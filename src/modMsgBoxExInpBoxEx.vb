@@ -39,14 +39,25 @@ Public Module modMsgBoxExInpBoxEx
         Dim captions As Object() = If(buttons Is Nothing, New Object() {"OK"}, CType(buttons, Object()))
         Dim count As Integer = Math.Min(captions.Length, 4)
 
+        ' The title gives the box a title bar; the client area keeps its designed size under it.
+        Dim clientSize As Size = frm.ClientSize
+        frm.Text = If(String.IsNullOrEmpty(title), txtTitel, title)
+        frm.ClientSize = clientSize
+
+        ' Each button is as wide as its caption needs, the next one follows it, and the box
+        ' widens when the row does not fit.
         For i As Integer = 0 To 3
             btns(i).Visible = i < count
-            If i < count Then btns(i).Text = CStr(captions(i))
+            If i < count Then
+                btns(i).Text = CStr(captions(i))
+                btns(i).Width = Math.Max(btns(i).Width, TextRenderer.MeasureText(btns(i).Text, btns(i).Font).Width + 16)
+                If i > 0 Then btns(i).Left = btns(i - 1).Right + 6
+            End If
         Next
+        frm.Width += Math.Max(0, btns(count - 1).Right + 36 - frm.ClientSize.Width)
         frm.AcceptButton = btns(If(defaultButton >= 1 And defaultButton <= count, defaultButton, 1) - 1)
         frm.CancelButton = btns(If(cancelButton >= 1 And cancelButton <= count, cancelButton, count) - 1)
 
-        frm.Text = If(String.IsNullOrEmpty(title), txtTitel, title)
         frm.lblPrompt.Text = prompt
         frm.picIcon.Image = frm.ilIcons.Images(IconKey(icon))
         frm.cbDontShow.Visible = showDontShow

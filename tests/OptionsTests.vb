@@ -64,12 +64,20 @@ Public Class OptionsTests
     <Fact>
     Public Sub MessageBoxReturnsTheButtonAndInputBoxTheText()
         ResetSettings()
+        Dim buttons As Drawing.Rectangle() = Nothing, client As Drawing.Rectangle
         Using driver As New DialogDriver(Sub(f)
-                                             CType(f, frmMsgBoxEx).cbDontShow.Checked = True
-                                             ClickButton("Zwei")(f)
+                                             Dim box = CType(f, frmMsgBoxEx)
+                                             buttons = {box.btn1.Bounds, box.btn2.Bounds, box.btn3.Bounds}
+                                             client = box.ClientRectangle
+                                             box.cbDontShow.Checked = True
+                                             ClickButton("Adresse in Zwischenablage")(f)
                                          End Sub)
-            Assert.Equal(258, MsgBoxEx("Frage", New Object() {"Eins", "Zwei", "Drei"}, eIcons.vbQuestion, 1, 3, True, "Titel", ""))
+            Assert.Equal(258, MsgBoxEx("Frage", New Object() {"Eins", "Adresse in Zwischenablage", "Drei"}, eIcons.vbQuestion, 1, 3, True, "Titel", ""))
         End Using
+        ' Every button lies whole inside the box, beside the others, the long caption's one wider.
+        Assert.All(buttons, Sub(b) Assert.True(client.Contains(b)))
+        Assert.True(buttons(0).Right < buttons(1).Left And buttons(1).Right < buttons(2).Left)
+        Assert.True(buttons(1).Width > buttons(0).Width)
         Using driver As New DialogDriver(Sub(f)
                                              FindControl(Of TextBox)(f, Function(t) True).Text = "Büro"
                                              ClickButton("OK")(f)

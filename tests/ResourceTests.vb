@@ -50,6 +50,7 @@ Public Class ResourceTests
         End Using
         Using box As New frmMsgBoxEx
             Assert.Equal(4, box.ilIcons.Images.Count)
+            Assert.NotNull(box.picInfo.Image)
         End Using
     End Sub
 End Class

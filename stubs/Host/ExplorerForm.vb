@@ -29,7 +29,8 @@ Public Class ExplorerForm
         AddNodes(Tree.Nodes, host.Store.Folders())
         Tree.ExpandAll()
         ShowAddinControls()
-        AddHandler host.CaptionsChanged, Sub() ShowAddinControls()
+        ' As in Office, the captions are read again after the add-in's handler has returned.
+        AddHandler host.CaptionsChanged, Sub() BeginInvoke(New MethodInvoker(AddressOf ShowAddinControls))
         AddHandler Tree.AfterSelect, Sub() ShowFolder()
         AddHandler List.SelectedIndexChanged, Sub() SelectionChanged()
         AddHandler List.DoubleClick, Sub() OpenInspector()

@@ -384,12 +384,13 @@ Public Class frmTelephoneNumberFormats
             cursorButton.Text = cursorButton.Tag.Item2
 
             ' Read when a slot button receives the drop, which then asks for the static text. It
-            ' is cleared there and in Load.
+            ' is cleared there, in Load and when the drag has ended.
             If e.Item.Tag.item3 = "~ZT" Then
                 askForAdditionalText = True
             End If
             'eval command
             Me.DoDragDrop(cursorButton, DragDropEffects.Move)
+            askForAdditionalText = False
 
             'Remove cursor
             cursorButton.Text = ""

@@ -56,6 +56,7 @@ Public Module modMsgBoxExInpBoxEx
         Next
         frm.Width += Math.Max(0, btns(count - 1).Right + 36 - frm.ClientSize.Width)
         frm.AcceptButton = btns(If(defaultButton >= 1 And defaultButton <= count, defaultButton, 1) - 1)
+        frm.ActiveControl = CType(frm.AcceptButton, Button)
         frm.CancelButton = btns(If(cancelButton >= 1 And cancelButton <= count, cancelButton, count) - 1)
 
         frm.lblPrompt.Text = prompt
@@ -64,7 +65,7 @@ Public Module modMsgBoxExInpBoxEx
         If Not String.IsNullOrEmpty(dontShowText) Then frm.cbDontShow.Text = dontShowText
         frm.picInfo.Visible = Not String.IsNullOrEmpty(infoText)
         frm.picInfo.Tag = infoText
-        If frm.picInfo.Visible Then frm.ttForm.SetToolTip(frm.picInfo, infoText)
+        If Not String.IsNullOrEmpty(infoText) Then frm.ttForm.SetToolTip(frm.picInfo, infoText)
         If autoClose > 0 Then frm.tmrAutoClose.Interval = autoClose * 1000
 
         ' The form grows with a prompt that needs more lines than the label has.

@@ -69,10 +69,17 @@ Public Class OptionsTests
                                              Dim box = CType(f, frmMsgBoxEx)
                                              buttons = {box.btn1.Bounds, box.btn2.Bounds, box.btn3.Bounds}
                                              client = box.ClientRectangle
-                                             box.cbDontShow.Checked = True
-                                             ClickButton("Adresse in Zwischenablage")(f)
+                                             Dim enter = Message.Create(box.ActiveControl.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
+                                             box.ActiveControl.PreProcessMessage(enter)
                                          End Sub)
-            Assert.Equal(258, MsgBoxEx("Frage", New Object() {"Eins", "Adresse in Zwischenablage", "Drei"}, eIcons.vbQuestion, 1, 3, True, "Titel", ""))
+            ' Enter presses the given default button, the second one.
+            Assert.Equal(2, MsgBoxEx("Frage", New Object() {"Eins", "Adresse in Zwischenablage", "Drei"}, eIcons.vbQuestion, 2, 3, False, "Titel", ""))
+        End Using
+        Using driver As New DialogDriver(Sub(f)
+                                             CType(f, frmMsgBoxEx).cbDontShow.Checked = True
+                                             ClickButton("OK")(f)
+                                         End Sub)
+            Assert.Equal(257, MsgBoxEx("Frage", Nothing, eIcons.vbQuestion, 1, 1, True, "Titel", ""))
         End Using
         ' Every button lies whole inside the box, beside the others, the long caption's one wider.
         Assert.All(buttons, Sub(b) Assert.True(client.Contains(b)))

@@ -131,14 +131,13 @@ Partial Public Class AddinModule
         SaveSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", GetSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto", "1;7;11;12"))
       End If
 
-      ' alte Einstellungen löschen
-      DeleteSetting("DranoNia", "OlFormatNumbers", "TelephonDatafields")
-      ' Any exception in this block, including from these deletes, is swallowed, so the remaining
-      ' steps are skipped without notice.
-      DeleteSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto")
+      ' alte Einstellungen löschen, nur wo es sie noch gibt
+      If Not String.IsNullOrEmpty(GetSetting("DranoNia", "OlFormatNumbers", "TelephonDatafields", String.Empty)) Then DeleteSetting("DranoNia", "OlFormatNumbers", "TelephonDatafields")
+      ' An exception in this block skips the remaining steps; it is written to the log.
+      If Not String.IsNullOrEmpty(GetSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto", String.Empty)) Then DeleteSetting("DranoNia", "OlFormatNumbers", "TelephonDatafieldsAuto")
 
     Catch ex As Exception
-
+      gobjLogger.Error(ex)
     End Try
   End Sub
   Private Sub AddinModule_AddinBeginShutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.AddinBeginShutdown

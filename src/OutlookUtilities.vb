@@ -192,7 +192,9 @@ Module OutlookUtilities
             If currentSession Is Nothing Then Return True
             ' An untracked session returns False without Logoff; ByRef means the caller's variable
             ' is always cleared.
-            If Not m_sessions.Contains(currentSession) Then Return False
+            SyncLock (m_lock)
+                If Not m_sessions.Contains(currentSession) Then Return False
+            End SyncLock
 
             currentSession.Logoff()
 

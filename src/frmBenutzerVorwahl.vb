@@ -158,14 +158,16 @@ Public Class frmBenutzerVorwahl
                     lineOfFile = sr.ReadLine
 
                     ' StringSplitOptions.None keeps empty fields. "49;30;Berlin;" splits into
-                    ' {"49", "30", "Berlin", ""}. A line needs at least two semicolons for
-                    ' entries(2) to exist.
+                    ' {"49", "30", "Berlin", ""}. A line with fewer than two semicolons, a blank
+                    ' one among them, is skipped.
                     Dim entries() As String = lineOfFile.Split(New [String]() {";"}, StringSplitOptions.None)
+                    If entries.Length < 3 Then Continue While
                     Dim xmlCountryNode As XmlNode = refXMLDocument.SelectSingleNode("/countries/country[@prefix='" & entries(0) & "']/numbers/number[@prefix='" & entries(1) & "']")
 
-                    ' Codes already in the document are skipped silently and get no grid row, so
-                    ' the grid holds only entries that were actually added.
-                    If xmlCountryNode Is Nothing Then
+                    ' Codes already in the document, and codes of a country the document does not
+                    ' hold, are skipped silently and get no grid row, so the grid holds only
+                    ' entries that were actually added.
+                    If xmlCountryNode Is Nothing AndAlso refXMLDocument.SelectSingleNode("/countries/country[@prefix='" & entries(0) & "']") IsNot Nothing Then
 
                         dgvBenutzerVorwahlen.Rows.Add("+" & entries(0), entries(1), entries(2))
 
@@ -285,11 +287,12 @@ Public Class frmBenutzerVorwahl
             lineOfFile = sr.ReadLine
 
             Dim entries() As String = lineOfFile.Split(New [String]() {";"}, StringSplitOptions.None)
+            If entries.Length < 3 Then Continue While
             Dim xmlCountryNode As XmlNode = refXMLDocument.SelectSingleNode("/countries/country[@prefix='" & entries(0) & "']/numbers/number[@prefix='" & entries(1) & "']")
 
             ' Lines whose codes are already present, including repeats from earlier in the same
-            ' file, are not added again.
-            If xmlCountryNode Is Nothing Then
+            ' file, are not added again, and neither are lines of an unknown country.
+            If xmlCountryNode Is Nothing AndAlso refXMLDocument.SelectSingleNode("/countries/country[@prefix='" & entries(0) & "']") IsNot Nothing Then
 
                 dgvBenutzerVorwahlen.Rows.Add("+" & entries(0), entries(1), entries(2))
 

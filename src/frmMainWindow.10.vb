@@ -235,11 +235,11 @@ Partial Public Class frmMainWindow
     ''' </summary>
     Private Sub tbPräfix_TextChanged(sender As Object, e As EventArgs) Handles tbPräfix.TextChanged
         If tbPräfix.Text.Contains(";") Then
-            Dim i = tbPräfix.SelectionStart
+            ' The caret keeps its place among the characters that stay. For example, typing ";"
+            ' into "0" gives "0;" with the caret at 2, and the result is "0" with the caret at 1.
+            Dim i = Replace(tbPräfix.Text.Substring(0, tbPräfix.SelectionStart), ";", "").Length
             tbPräfix.Text = Replace(tbPräfix.Text, ";", "")
-            ' This moves the caret back by the one character removed. For example, typing ";" into
-            ' "0" gives "0;" with the caret at 2, and the result is "0" with the caret at 1.
-            tbPräfix.SelectionStart = i - 1
+            tbPräfix.SelectionStart = i
         Else
             tbPräfix.BackColor = Color.White
         End If

@@ -195,6 +195,7 @@ Partial Public Class frmMainWindow
         End If
         ' This dialog only displays values and writes nothing back.
         objShowDefFormat.ShowDialog()
+        objShowDefFormat.Dispose()
     End Sub
 
     '''<summary>

@@ -21,7 +21,8 @@ Partial Public Class frmMainWindow
 
     Public Sub MainWindow_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        If importIsRunning = True Then e.Cancel = True
+        ' A cancelled close keeps the window and everything it holds.
+        If importIsRunning = True Then e.Cancel = True : Exit Sub
 
         ' Defaults are saved only when the window is visible.
         If Me.Visible = True Then setDefault()

@@ -316,7 +316,10 @@ Partial Public Class frmMainWindow
                     destinFolder = gobjRDO.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderContacts)
                 End If
 
-                destinFolder = CType(gobjRDO.PickFolder(destinFolder, My.Resources.AddInResources.txtSelectContactFolder, Type.Missing, Type.Missing, Type.Missing), Redemption.RDOFolder2)
+                Dim startFolder As Redemption.RDOFolder2 = destinFolder
+                destinFolder = CType(gobjRDO.PickFolder(startFolder, My.Resources.AddInResources.txtSelectContactFolder, Type.Missing, Type.Missing, Type.Missing), Redemption.RDOFolder2)
+                ' The start folder is released here; Finally releases the picked one.
+                If startFolder IsNot Nothing AndAlso Marshal.IsComObject(startFolder) Then Marshal.ReleaseComObject(startFolder)
             End If
 
             '*************** Ordnercheck ************
@@ -396,9 +399,9 @@ Partial Public Class frmMainWindow
 
     Private Sub btnKontakteFormatieren_Click(sender As Object, e As EventArgs) Handles btnKontakteFormatieren.Click
         Dim progress As frmProgress
-        ' hh is a 12-hour clock, so runs at 02:05 and 14:05 on the same day get the same name. The
-        ' StreamWriter below overwrites an existing file.
-        Dim outputFile As String = Format(Now(), "yyyy-MM-dd-hh-mm") & "_FormatNumbers.txt"
+        ' HH is a 24-hour clock, so only runs within the same minute share a name. The StreamWriter
+        ' below overwrites an existing file.
+        Dim outputFile As String = Format(Now(), "yyyy-MM-dd-HH-mm") & "_FormatNumbers.txt"
 
         ' A True result stops the run. Both this check and the demo check sit before Try, so no
         ' log file is written for them.
@@ -417,8 +420,8 @@ Partial Public Class frmMainWindow
             'Erstmal checken, ob überhaupt Kontakte ausgewählt wurden
             'Prozessvariablen prüfen -> leider nicht so schön wie gewünscht, aber in dieser Art halt
             If proceedCurrentFolder = False And proceedExplorerElement = False And proceedInspectorElement = False Then
-                ' This exit and the next one pass through Finally. The log file is written from
-                ' outputLog and opened even though nothing was formatted.
+                ' This exit and the next one pass through Finally, which writes no log file
+                ' because no progress window was opened.
                 MsgBox(My.Resources.AddInResources.txtSelectContacts, MsgBoxStyle.Exclamation, "Problem:")
                 lblKontakte.ForeColor = Color.Red
                 Exit Sub
@@ -490,16 +493,21 @@ Partial Public Class frmMainWindow
         Catch exc As Exception
             MsgBox("Problem: " & exc.Message)
         Finally
+            ' Cursor and progress window are restored after an error as well.
+            Me.Cursor = Cursors.Default
+            If progress IsNot Nothing Then
+                progress.Close()
+
+                ' applicationPath and the file name are joined directly, so applicationPath is
+                ' expected to end with a path separator.
+                Using writer As IO.StreamWriter = New IO.StreamWriter(applicationPath & outputFile)
+                    writer.Write(outputLog)
+                End Using
+
+                ' Opens the log with the program the shell associates with .txt files.
+                runURL(applicationPath & outputFile)
+            End If
             progress = Nothing
-
-            ' applicationPath and the file name are joined directly, so applicationPath is
-            ' expected to end with a path separator.
-            Using writer As IO.StreamWriter = New IO.StreamWriter(applicationPath & outputFile)
-                writer.Write(outputLog)
-            End Using
-
-            ' Opens the log with the program the shell associates with .txt files.
-            runURL(applicationPath & outputFile)
 
             IsPreview = True
         End Try
@@ -618,6 +626,8 @@ Partial Public Class frmMainWindow
         Catch exc As Exception
             MsgBox("Problem: " & exc.Message)
         Finally
+            Me.Cursor = Cursors.Default
+            If progress IsNot Nothing Then progress.Close()
             progress = Nothing
         End Try
     End Sub

@@ -167,6 +167,8 @@ Partial Public Class frmMainWindow
                 Catch ex As System.Exception
                     MsgBox("Problem: " & ex.Message)
                 Finally
+                    Me.Cursor = Cursors.Default
+                    If objProgress IsNot Nothing Then objProgress.Close()
                     objProgress = Nothing
                 End Try
             End If

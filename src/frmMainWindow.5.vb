@@ -451,19 +451,19 @@ Partial Public Class frmMainWindow
     Public Sub formatFaxNumber(ByRef contact As Outlook.ContactItem)
         currContItem = contact
         If rbFaxnummerAusblenden.Checked Then
-            If cbFaxGes.Checked Then
-                ' The prefix is prepended whether or not the field is empty. Running this again on
-                ' the same contact prepends it a second time.
+            ' The prefix goes only in front of a fax number that is there and not hidden yet, so an
+            ' empty field stays empty and a second run adds no second prefix.
+            If cbFaxGes.Checked AndAlso contact.BusinessFaxNumber <> "" AndAlso Not contact.BusinessFaxNumber.StartsWith(tbPräfix.Text) Then
                 contact.BusinessFaxNumber = tbPräfix.Text + contact.BusinessFaxNumber
                 ' 3, 9 and 13 are the arrContactFields indices of the business, home and other fax
                 ' fields, the same indices used in formatEveryNumber.
                 updateFaxXML(contact.EntryID, 3, 3, tbPräfix.Text)
             End If
-            If cbFaxPriv.Checked Then
+            If cbFaxPriv.Checked AndAlso contact.HomeFaxNumber <> "" AndAlso Not contact.HomeFaxNumber.StartsWith(tbPräfix.Text) Then
                 contact.HomeFaxNumber = tbPräfix.Text + contact.HomeFaxNumber
                 updateFaxXML(contact.EntryID, 9, 9, tbPräfix.Text)
             End If
-            If cbWeiteres.Checked Then
+            If cbWeiteres.Checked AndAlso contact.OtherFaxNumber <> "" AndAlso Not contact.OtherFaxNumber.StartsWith(tbPräfix.Text) Then
                 contact.OtherFaxNumber = tbPräfix.Text + contact.OtherFaxNumber
                 updateFaxXML(contact.EntryID, 13, 13, tbPräfix.Text)
             End If

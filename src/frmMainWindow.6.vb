@@ -156,7 +156,10 @@ Partial Public Class frmMainWindow
                 If subFolder.DefaultMessageClass.StartsWith("IPM.Contact") Then
                     ' A True result stops the whole walk at the first contact that produced a
                     ' preview.
-                    If updatePreviewFolder(subFolder) Then Return True
+                    If updatePreviewFolder(subFolder) Then
+                        If Runtime.InteropServices.Marshal.IsComObject(subFolder) Then Runtime.InteropServices.Marshal.ReleaseComObject(subFolder)
+                        Return True
+                    End If
                 End If
                 ' Each subfolder's COM wrapper is released once it has been searched, so Outlook
                 ' objects are not held open across large folder trees.

@@ -256,7 +256,7 @@ Partial Public Class frmMainWindow
         outputLog &= "--------------------------------------------------------------------------------" + vbCrLf
         outputLog &= ("o " + My.Resources.AddInResources.txtAddressInformations + ": " + If(cbAdressinformationen.Checked, My.Resources.AddInResources.txtYes, My.Resources.AddInResources.txtNo)) + vbCrLf
         ' cbCountry is read only when cbAktuellerStandort is checked.
-        outputLog = outputLog & ("o " + My.Resources.AddInResources.txtNotReplace + ": " + If(cbAktuellerStandort.Checked, cbCountry.SelectedItem, My.Resources.AddInResources.txtNo)) & vbCrLf & vbCrLf
+        outputLog = outputLog & ("o " + My.Resources.AddInResources.txtCurrentLocation + ": " + If(cbAktuellerStandort.Checked, cbCountry.SelectedItem, My.Resources.AddInResources.txtNo)) & vbCrLf & vbCrLf
         outputLog &= "--------------------------------------------------------------------------------" + vbCrLf
         outputLog &= (My.Resources.AddInResources.txtPrefix + vbCrLf)
         outputLog &= "--------------------------------------------------------------------------------" + vbCrLf

@@ -1043,6 +1043,8 @@ Public Class frmTelephoneNumberFormats
         ' slot. Characters are consumed one at a time and appended in order.
         matchless = Replace(matchValue, strPlaceholder, "")
         While matchless.Length > 0
+            ' Any other character gets no slot.
+            tmpElement = Nothing
             If matchless.StartsWith(",") Then
                 ' The Position given here is renumbered by UpdatePositions when ResetSlots runs.
                 tmpElement = New TelephoneNumberElement(",", elementToIconIndex(My.Resources.FileNameResources.txtSplitSign), listOfSlots.Count + 1, ",")
@@ -1056,7 +1058,7 @@ Public Class frmTelephoneNumberFormats
 
             matchless = matchless.Remove(0, 1)
             'Das Trennzeichen wird jedes mal am Ende der Liste angefügt und erhält den Index listOfSlots.Count + 1
-            listOfSlots.Add(tmpElement)
+            If tmpElement IsNot Nothing Then listOfSlots.Add(tmpElement)
         End While
     End Sub
 
@@ -1078,9 +1080,10 @@ Public Class frmTelephoneNumberFormats
         listOfSlots.Clear()
 
         ' Each match starts at a ~ and runs up to the next ~ or the end of the mask, so split
-        ' signs stay inside the match of the element they follow. Anything before the first ~
-        ' belongs to no match and is ignored. A ~ always starts a new match, so it cannot occur
-        ' inside static text. Example: ~CC ~AC-~CN yields "~CC ", "~AC-" and "~CN".
+        ' signs stay inside the match of the element they follow. Split signs before the first ~
+        ' belong to no match and become the leading slots. A ~ always starts a new match, so it
+        ' cannot occur inside static text. Example: ~CC ~AC-~CN yields "~CC ", "~AC-" and "~CN".
+        If mask.IndexOf("~") > 0 Then CheckSplitSign(mask.Substring(0, mask.IndexOf("~")), "")
         matches = strOE.Match(mask)
         While matches.Success
 

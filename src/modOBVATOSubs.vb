@@ -108,6 +108,8 @@ Friend Module modOBVATOSubs
   Public Declare Function GetWindowRect Lib "user32.dll" (ByVal hWnd As IntPtr, ByRef lpRect As apiRECT) As Integer
 
   Public hWndTimer As IntPtr
+  ' Kept here so that the callback stays alive until the timer has fired.
+  Private ReadOnly SchedMouseclickTimer As dSchedMouseclickTimerProc = AddressOf SchedMouseclickTimerProc
   Private Const idTimer As Integer = 777
 
   Public Structure apiRECT
@@ -120,8 +122,8 @@ Friend Module modOBVATOSubs
   Public Declare Function MoveWindow Lib "user32.dll" (ByVal hHnd As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal bRepaint As Integer) As Integer
 
 #Region "  Public API-Calls"
-  Private Declare Function GetSystemMenu Lib "user32" (ByVal hwnd As Long, ByVal bRevert As Long) As Long
-  Private Declare Function EnableMenuItem Lib "user32" (ByVal hMenu As Long, ByVal wIDEnableItem As Long, ByVal wEnable As Long) As Long
+  Private Declare Function GetSystemMenu Lib "user32" (ByVal hwnd As IntPtr, ByVal bRevert As Integer) As IntPtr
+  Private Declare Function EnableMenuItem Lib "user32" (ByVal hMenu As IntPtr, ByVal wIDEnableItem As Integer, ByVal wEnable As Integer) As Integer
   Public Declare Function GetForegroundWindow Lib "user32" () As IntPtr
   Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
   Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
@@ -248,8 +250,8 @@ Friend Module modOBVATOSubs
   Public Const WS_HSCROLL As Integer = &H100000
   Public Const WS_VSCROLL As Integer = &H200000
 
-  Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Long) As Integer
-  Public Delegate Sub dSchedMouseclickTimerProc()
+  Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
+  Public Delegate Sub dSchedMouseclickTimerProc(ByVal hWnd As IntPtr, ByVal uMsg As Integer, ByVal idEvent As IntPtr, ByVal dwTime As Integer)
   Public Declare Function SetTimer Lib "user32" (ByVal hWnd As IntPtr, ByVal nIDEvent As Integer, ByVal uElapse As Integer, ByVal lpTimer As dSchedMouseclickTimerProc) As Integer
   Public Declare Function KillTimer Lib "user32" (ByVal hWnd As IntPtr, ByVal nIDEvent As Integer) As Integer
 
@@ -328,7 +330,7 @@ Friend Module modOBVATOSubs
       pg.Dispose()
     Next
     InvisibleTabPages.Clear()
-    InvisibleTabPages = Nothing
+    InvisibleTabPages = New List(Of TabPage)
   End Sub
 
   Public Function ScaleImage(ByVal SourceImage As Image, ByVal TargetHeight As Integer, ByVal TargetWidth As Integer) As Image
@@ -1023,6 +1025,7 @@ WeiterSuchenAb:
       While GetTextWidth(strTemp, ctrl) + dotWidth > ctrl.Width - ExtraSpace
         WegLi = WegLi - 1
         WegRe = WegRe - 1
+        If WegLi < 1 Or WegRe < 1 Then Exit While
         strTemp = Left$(strTemp, WegLi) & DotsString & Right$(strTemp, WegRe)
       End While
       AdjustedPath2 = strTemp
@@ -1790,7 +1793,7 @@ WeiterSuchenAb:
     Do Until cntRes = 4 Or cntChars = cntLen
       cntChars = cntChars + 1
       SXstrIn = Mid$(strIn, cntChars, 1)
-      Select Case SXstrIn
+      Select Case UCase(SXstrIn)
         Case "B", "F", "P", "V"
           SXrc = 1
         Case "C", "G", "J", "K", "Q", "S", "X", "Z"
@@ -1834,7 +1837,6 @@ WeiterSuchenAb:
 #Region "Ctrl-Array bestimmen"
   Public Function FindControl(ByVal aControl As Object, ByVal aName As String)
     Dim c As Object
-    Dim test As Boolean
     On Error Resume Next
     For Each c In aControl.Controls
       Debug.Print(c.name)
@@ -1842,7 +1844,8 @@ WeiterSuchenAb:
         FindControl = c
         Exit Function
       Else
-        test = FindControl(c, aName)
+        FindControl = FindControl(c, aName)
+        If FindControl IsNot Nothing Then Exit Function
       End If
     Next c
   End Function
@@ -2013,9 +2016,9 @@ WeiterSuchenAb:
     Dim RetVal(1) As Date
 
     strStartDate = "1-1-" & CStr(Year)
-    StartDate = CDate(strStartDate)
+    StartDate = Date.ParseExact(strStartDate, "d-M-yyyy", Globalization.CultureInfo.InvariantCulture)
     strEndDate = "31-12-" & CStr(Year)
-    EndDate = CDate(strEndDate)
+    EndDate = Date.ParseExact(strEndDate, "d-M-yyyy", Globalization.CultureInfo.InvariantCulture)
 
     If WeekNumber = 53 Then
       If StartDate.DayOfWeek <> DayOfWeek.Thursday And EndDate.DayOfWeek <> DayOfWeek.Thursday Then
@@ -2089,9 +2092,9 @@ WeiterSuchenAb:
 
   Public Function VarPtr(ByVal o As Object) As IntPtr
     Dim handle As GCHandle = GCHandle.Alloc(o, GCHandleType.Pinned)
-    Dim PtrToObj As Integer = handle.AddrOfPinnedObject().ToInt32
+    Dim PtrToObj As IntPtr = handle.AddrOfPinnedObject()
     handle.Free()
-    Return CType(PtrToObj, IntPtr)
+    Return PtrToObj
   End Function
 
   Public Function DeleteItem(strFrom As String, strItem As String, strDelimiter As String) As String
@@ -2286,14 +2289,14 @@ WeiterSuchenAb:
     MiddleButton = CBool(GetAsyncKeyState(4) And &H8000)
   End Function
 
-  Public Sub SchedMouseclickTimerProc()
+  Public Sub SchedMouseclickTimerProc(ByVal hWnd As IntPtr, ByVal uMsg As Integer, ByVal idEvent As IntPtr, ByVal dwTime As Integer)
     KillTimer(hWndTimer, idTimer)
     RightClick()
   End Sub
 
   Public Sub SchedMouseClick(hWnd As IntPtr)
     hWndTimer = hWnd
-    SetTimer(hWndTimer, idTimer, &H14, AddressOf SchedMouseclickTimerProc)
+    SetTimer(hWndTimer, idTimer, &H14, SchedMouseclickTimer)
   End Sub
 
   Public Function GetCurrentX() As Integer

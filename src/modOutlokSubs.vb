@@ -637,10 +637,11 @@ Public Module modOutlokSubs
         Dim rst As RDO.RDOStore = Nothing
         Dim intAnswer As Integer
 
+        ' Guards against re-entry, since DoEvents and the message box let events run this method
+        ' again while it is still active. A nested call leaves before Try, so its Finally does not
+        ' clear the flag of the running one.
+        If CFDDSRunning Then Exit Sub
         Try
-            ' Guards against re-entry, since DoEvents and the message box let events run this
-            ' method again while it is still active.
-            If CFDDSRunning Then Exit Sub
             CFDDSRunning = True
 
             ' Try opening each RDOStore...
@@ -1083,7 +1084,7 @@ Public Module modOutlokSubs
                     sName = objAccount.Name
                     gobjOutlookAccounts.Add(sName, sName & "|" & objAccount.AccountTypeStr)
             End Select
-            If gobjOutlookAccounts.Keys.Count = 1 Then gstrDefAccount = gobjOutlookAccounts(gobjOutlookAccounts.Keys.First)
+            If gobjOutlookAccounts.Keys.Count = 1 Then gstrDefAccount = gobjOutlookAccounts.Keys.First
         Next
 
         GetOutlookAccounts = True
@@ -1364,7 +1365,7 @@ Done:
                 Loop
                 If .Items.Count > 0 Then
                     strEID = .Items.Item(1).EntryID
-                    strStID = .Items.Item(1).Parent.EntryID
+                    strStID = .Items.Item(1).Parent.StoreID
                     ' Must return as OL, but search in RDO...
                     Try
                         If Not AsOutlookContact Then

@@ -123,7 +123,7 @@ Module modWinForms
             ' DeclaredOnly makes this test true only when the runtime type itself declares Items,
             ' so a subclass that merely inherits Items skips item translation.
             If ctl.GetType().GetProperty("Items", Reflection.BindingFlags.DeclaredOnly Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public) IsNot Nothing Then
-                For i_Group = 0 To ctl.Items.Count
+                For i_Group = 0 To ctl.Items.Count - 1
                     ' Item keys follow the same pattern: "<Name>.Items", then "<Name>.Items1",
                     ' "<Name>.Items2". An empty result leaves the item as it is.
                     strText = crm.GetString(ctl.Name & ".Items" & If(i_Group = 0, "", i_Group.ToString), CtrlLng)
@@ -280,7 +280,8 @@ Module modWinForms
         Dim MaxWidth As Integer = 0
 
         On Error Resume Next
-        If TypeOf aControl Is Windows.Forms.ListView Then
+        ' A ListView without a small image list has nothing to scale here.
+        If TypeOf aControl Is Windows.Forms.ListView AndAlso CType(aControl, ListView).SmallImageList IsNot Nothing Then
             Dim LV As ListView = aControl
             Dim newImgHeight As Integer
             Dim newImgWidth As Integer
@@ -295,12 +296,10 @@ Module modWinForms
             ' ColorDepth is carried over so the scaled images keep the original depth.
             Dim newImgLst As ImageList = New ImageList With {.ColorDepth = ImgLst.ColorDepth,
                                                              .ImageSize = New Size(newImgWidth, newImgHeight)}
-            Dim s As String
-            Dim enumerator As StringEnumerator = ImgLst.Images.Keys.GetEnumerator()
-            Do While enumerator.MoveNext
-                s = enumerator.Current
-                newImgLst.Images.Add(s, ScaleImage(ImgLst.Images(s), newImgHeight, newImgWidth))
-            Loop
+            ' Taken by index, so images without a key keep their place.
+            For i As Integer = 0 To ImgLst.Images.Count - 1
+                newImgLst.Images.Add(ImgLst.Images.Keys(i), ScaleImage(ImgLst.Images(i), newImgHeight, newImgWidth))
+            Next
             LV.SmallImageList = newImgLst
             LV = Nothing
         ElseIf TypeOf aControl Is Windows.Forms.ContextMenuStrip Then
@@ -630,6 +629,7 @@ Module modWinForms
                         objFont = New Font(objFontFamily.Name, 8, FontStyle.Regular)
                         objLogFont = New LOGFONT()
                         objFont.ToLogFont(objLogFont)
+                        objFont.Dispose()
 
                         ' With both flags false nothing is listed; with both true every family
                         ' with a Regular style is listed.
@@ -641,7 +641,6 @@ Module modWinForms
 
                             objLogFont = Nothing
 
-                            objFont.Dispose()
                             objFont = Nothing
 
                             .Items.Add(objFontFamily.Name)

@@ -321,6 +321,8 @@ Partial Public Class ucCommonOptions
     If Startup Then Exit Sub
 
     Call SaveSetting("SmartTools", "OlFormatNumbers", "DoProto", IIf(cbDoProto.Checked, "1", "0"))
+    ' The main log follows the switch even when there is no update client.
+    gobjLogger.Level = IIf(cbDoProto.Checked, SmartTools.Logging.Logger.LoggingLevel.Debug, SmartTools.Logging.Logger.LoggingLevel.Informational)
     If Not gobjAutoUpdate Is Nothing Then
       If cbDoProto.Checked Then
         gobjLogger.Level = SmartTools.Logging.Logger.LoggingLevel.Debug

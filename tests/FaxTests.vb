@@ -37,8 +37,11 @@ Public Class FaxTests
         Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
 
         Run(window, restore:=False)
+        ' A second run adds no second prefix, and an empty fax field stays empty.
+        Run(window, restore:=False)
         Assert.Equal("#089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)
         Assert.Equal("#0711 123456-99", HostTests.Contact(host, "Beispiel GmbH").BusinessFaxNumber)
+        Assert.Equal("", HostTests.Contact(host, "Schmidt, Eva").BusinessFaxNumber)
         Assert.Equal("0221 998877", HostTests.Contact(host, "Schmidt, Eva").HomeFaxNumber)
         Run(window, restore:=True)
         Assert.Equal("089 1234568", HostTests.Contact(host, "Müller, Hans").BusinessFaxNumber)

@@ -113,4 +113,33 @@ Public Class NumberRuleTests
             Assert.Equal(0, areaCodes.dgvBenutzerVorwahlen.Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ImportOfAreaCodesSkipsLinesItCannotUse()
+        ResetSettings()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "codes-" & Guid.NewGuid().ToString("N") & ".fndata")
+        ' A blank line, a short line and a country that the table does not hold.
+        IO.File.WriteAllText(file, "49;777;Musterstadt;" & vbLf & vbLf & "49;" & vbLf & "999;12;Nirgendwo;" & vbLf & "43;5555;Beispieldorf;" & vbLf)
+        Using window = OpenWindow()
+            Dim areaCodes = Member(Of frmBenutzerVorwahl)(window, "objBenutzerVorwahl")
+            Using driver As New DialogDriver(Sub(f)
+                                                 Try
+                                                     areaCodes.btnLaden.PerformClick()
+                                                 Finally
+                                                     ClickButton("Schließen")(f)
+                                                 End Try
+                                             End Sub,
+                                             Sub(f)
+                                                 FindControl(Of ComboBox)(f, Function(c) c.Visible And c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                 ClickButton("Open")(f)
+                                             End Sub,
+                                             ClickButton("OK"))
+                window.btnBenutzerVorwahlen.PerformClick()
+                Assert.Contains("Vorwahlen importieren", driver.Seen(2))
+            End Using
+            Assert.Equal(2, areaCodes.dgvBenutzerVorwahlen.Rows.Count)
+            Assert.Equal("+49 (777) 123", FormatNumber(window, "0777 123"))
+            IO.File.Delete(Member(Of String)(window, "applicationPath") & "userCodeData.dat")
+        End Using
+    End Sub
 End Class

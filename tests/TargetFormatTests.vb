@@ -45,5 +45,10 @@ Public Class TargetFormatTests
             editor.InitDialog("~ZDT ~CN", "49", "89", "123456")
             Assert.Equal("Text 123456", editor.lblPreview.Text)
         End Using
+        ' A character after a token that is none of the split signs gets no slot.
+        Using editor As New frmTelephoneNumberFormats
+            editor.InitDialog("~CC.~AC- ~CN", "49", "89", "123456")
+            Assert.Equal("~CC~AC- ~CN", editor.GetMask())
+        End Using
     End Sub
 End Class

@@ -325,10 +325,8 @@ Partial Public Class ucCommonOptions
     gobjLogger.Level = IIf(cbDoProto.Checked, SmartTools.Logging.Logger.LoggingLevel.Debug, SmartTools.Logging.Logger.LoggingLevel.Informational)
     If Not gobjAutoUpdate Is Nothing Then
       If cbDoProto.Checked Then
-        gobjLogger.Level = SmartTools.Logging.Logger.LoggingLevel.Debug
         gobjAutoUpdate.Logger.Level = SmartTools.Logging.Logger.LoggingLevel.Debug
       Else
-        gobjLogger.Level = SmartTools.Logging.Logger.LoggingLevel.Informational
         gobjAutoUpdate.Logger.Level = SmartTools.Logging.Logger.LoggingLevel.Informational
       End If
     End If

@@ -1,5 +1,5 @@
 ' Stand-in for Microsoft.Office.Core (Office's shared library): the command bars that
-' modOutlokSubs' online/offline helpers use. Nothing on a job's path calls them.
+' modOutlookSubs' online/offline helpers use. Nothing on a job's path calls them.
 Namespace Microsoft.Office.Core
   Public Class CommandBarControl
     Public Property Enabled As Boolean

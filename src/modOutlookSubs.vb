@@ -10,7 +10,7 @@ Namespace RenreDex
 ''' State is kept in module-level fields. gobjRDO and the other RDO objects are filled by InitRDOs
 ''' and cleared by ResetRDOs, and most methods here use them without checking.
 ''' </summary>
-Public Module modOutlokSubs
+Public Module modOutlookSubs
     ''' <summary>
     ''' One-based list of category names, filled by GetCatListFromReg for versions below 12. Index 0
     ''' stays empty and cntCatList holds the count.

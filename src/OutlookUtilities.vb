@@ -160,9 +160,9 @@ Module OutlookUtilities
             gobjLogger.Debug("LogOnSession/Looping...")
             ' Each store is read on its own so that an error from one store does not fail the
             ' whole logon.
-            For Each rdoFolder As Redemption.RDOStore In currentSession.Stores
+            For Each rdoStore As Redemption.RDOStore In currentSession.Stores
                 Try
-                    testProperty = rdoFolder.EntryID
+                    testProperty = rdoStore.EntryID
                 Catch
                     ' -- Do nothing --
                 End Try

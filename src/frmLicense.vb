@@ -42,7 +42,7 @@ Public Class frmLicense
 
         'Spaltenbreite der Spalte mit dem Titel anpassen
         Dim clmLength, addLength As Single
-        Dim TableSakeFile As String
+        Dim strLICFile As String
 
         SetFormOptics(Me, True, Nothing, False)
 
@@ -64,14 +64,14 @@ Public Class frmLicense
         Me.lblLicense.Text = "?????"
         Me.lblReg.Text = "?????"
 
-        TableSakeFile = FindLICFile()
+        strLICFile = FindLICFile()
         ' "???" stands in when no license file is found, so the path tooltip is never empty.
-        If TableSakeFile = "" Then TableSakeFile = "???"
+        If strLICFile = "" Then strLICFile = "???"
 
         'alle Infofelder füllen
         With Me.ttForm
             .SetToolTip(Me.lblLF, LICFile)
-            .SetToolTip(Me.lblLICPath, PathOnly(TableSakeFile))
+            .SetToolTip(Me.lblLICPath, PathOnly(strLICFile))
             .SetToolTip(Me.lblCUAU, AppDataPath())
             .SetToolTip(Me.lblDomain, "OlFormatNumbers")
         End With

@@ -248,7 +248,7 @@ Partial Public Class frmMainWindow
     End Sub
 
     Private Sub updateRufnummerText()
-        Dim serienEventText As String
+        Dim directDialingText As String
 
         lblRufnummerStatus.Text = ""
 
@@ -267,8 +267,8 @@ Partial Public Class frmMainWindow
             ' txtDirectDialingHigh starts the text when direct dialing is the only option. After
             ' blocks and txtAnd, the lower-case form follows, giving txtSplitIntoBlocks & " " &
             ' txtAnd & " " & txtDirectDialingLow.
-            If lblRufnummerStatus.Text = "" Then serienEventText = My.Resources.AddInResources.txtDirectDialingHigh Else serienEventText = My.Resources.AddInResources.txtDirectDialingLow
-            lblRufnummerStatus.Text += serienEventText
+            If lblRufnummerStatus.Text = "" Then directDialingText = My.Resources.AddInResources.txtDirectDialingHigh Else directDialingText = My.Resources.AddInResources.txtDirectDialingLow
+            lblRufnummerStatus.Text += directDialingText
         End If
     End Sub
 

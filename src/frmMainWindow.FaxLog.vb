@@ -131,7 +131,7 @@ Partial Public Class frmMainWindow
     Private Sub writeFaxLog()
         ' Opened with append False, so the file is rewritten from the document each time. An empty
         ' log leaves an empty file.
-        Dim easyLogDataWriter As New System.IO.StreamWriter(Me.applicationPath & "Faxlog.dat", False)
+        Dim logDataWriter As New System.IO.StreamWriter(Me.applicationPath & "Faxlog.dat", False)
         Dim nodesContacts As Xml.XmlNodeList
         Dim nodesFaxes As Xml.XmlNodeList
 
@@ -145,14 +145,14 @@ Partial Public Class frmMainWindow
                     ' Fax attributes are read by position (from, to, prefix), so the attribute
                     ' order set in initFaxLog and updateFaxXML must stay the same. The trailing
                     ' ";" gives five split parts on reload, of which only the first four are read.
-                    easyLogDataWriter.WriteLine(nodesContacts(idc).Attributes(0).Value & ";" & nfax.Attributes(0).Value & ";" & nfax.Attributes(1).Value & ";" & nfax.Attributes(2).Value & ";")
+                    logDataWriter.WriteLine(nodesContacts(idc).Attributes(0).Value & ";" & nfax.Attributes(0).Value & ";" & nfax.Attributes(1).Value & ";" & nfax.Attributes(2).Value & ";")
                 Next
             Next
         End If
 
-        easyLogDataWriter.Flush()
-        easyLogDataWriter.Close()
-        easyLogDataWriter = Nothing
+        logDataWriter.Flush()
+        logDataWriter.Close()
+        logDataWriter = Nothing
 
     End Sub
 

@@ -201,7 +201,7 @@ Partial Public Class frmMainWindow
     '''<summary>
     '''Aufruf der Startseite von DranoNia
     '''</summary>
-    Private Sub pbDranoNiaLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSmartToolsLogo.Click
+    Private Sub pbSmartToolsLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSmartToolsLogo.Click
         ' runURL opens the web address in the system's default browser.
         runURL("http://www.vendor.example")
     End Sub

@@ -25,7 +25,6 @@ Partial Public Class frmMainWindow
     'Wird vom Windows Form-Designer benötigt.
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents pbDranoNiaLogo As System.Windows.Forms.PictureBox
     Friend WithEvents UcCommonOptions1 As RenreDex.ucCommonOptions
     Friend WithEvents ttForm As System.Windows.Forms.ToolTip
     Friend WithEvents btnShowStandard As System.Windows.Forms.Button

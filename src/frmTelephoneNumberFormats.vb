@@ -182,7 +182,7 @@ Public Class frmTelephoneNumberFormats
                                           {My.Resources.FileNameResources.txtBrackets, 2}}
 
     End Sub
-    Private Sub frmNameDragDrop_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmTelephoneNumberFormats_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         'Init cursor Button
         cursorButton = New Button
@@ -288,7 +288,7 @@ Public Class frmTelephoneNumberFormats
             If preFix = "add" Then
                 AddHandler buildContextMenu.Click, AddressOf Me.AddElement_Click
             ElseIf preFix = "change" Then
-                AddHandler buildContextMenu.Click, AddressOf Me.ChangeElementToXX_Click
+                AddHandler buildContextMenu.Click, AddressOf Me.ChangeElement_Click
             End If
         End If
     End Function
@@ -407,7 +407,7 @@ Public Class frmTelephoneNumberFormats
     ''' dropping slot or slotsplitter or ownImageControl (pDragDrop) from frmTelephoneNumberFormats, tvSelectionlist, \pictures
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub XXX_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver, tvSelectionList.DragOver
+    Private Sub frmTelephoneNumberFormats_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver, tvSelectionList.DragOver
 
         ' e.X and e.Y are screen coordinates. Converting them and subtracting half the size
         ' centres the cursor button on the pointer, e.g. 40 px to the left for an 80 px wide
@@ -902,7 +902,7 @@ Public Class frmTelephoneNumberFormats
     ''' An empty slot gets minimumSlotSize as its minimum size; a filled slot keeps the size
     ''' measured for its text as its minimum. Tag holds the list index that every slot handler uses.
     ''' </summary>
-    Private Sub InitSlot(ByRef currentFileNameElement As TelephoneNumberElement)
+    Private Sub InitSlot(ByRef currentElement As TelephoneNumberElement)
         Dim slotButton As New Button
         pDragDrop.Controls.Add(slotButton)
         slotButton.AllowDrop = True
@@ -915,16 +915,16 @@ Public Class frmTelephoneNumberFormats
         slotButton.Font = New Font("Segoe UI", 9.0!)
         slotButton.ImageAlign = ContentAlignment.MiddleLeft
         slotButton.ImageList = ilIcons16
-        slotButton.ImageIndex = currentFileNameElement.ImageIndex
+        slotButton.ImageIndex = currentElement.ImageIndex
         slotButton.Location = New Point(7, 29)
         slotButton.Margin = New Padding(0)
         slotButton.Padding = New Padding(0, 3, 0, 3)
-        slotButton.Tag = currentFileNameElement.Position
-        slotButton.Text = currentFileNameElement.Text
+        slotButton.Tag = currentElement.Position
+        slotButton.Text = currentElement.Text
         slotButton.TextImageRelation = TextImageRelation.ImageBeforeText
 
         'Wenn Button Text hat, setzte Min-Size gleich der jetzigen, sonst Min-Size
-        slotButton.MinimumSize = If(currentFileNameElement.Text <> String.Empty, slotButton.Size, minimumSlotSize)
+        slotButton.MinimumSize = If(currentElement.Text <> String.Empty, slotButton.Size, minimumSlotSize)
 
         'Handles
         AddHandler slotButton.DragOver, AddressOf slotButton_DragOver
@@ -1068,7 +1068,7 @@ Public Class frmTelephoneNumberFormats
     ''' </summary>
     Public Sub InterpretateMask(ByVal mask As String)
         'Zerlege Muster in Einzelteile
-        Dim strOE As New System.Text.RegularExpressions.Regex("~([^~]*?)([\, _\-])?(?=(~|$))")
+        Dim maskPattern As New System.Text.RegularExpressions.Regex("~([^~]*?)([\, _\-])?(?=(~|$))")
 
         Dim matches As System.Text.RegularExpressions.Match
 
@@ -1084,7 +1084,7 @@ Public Class frmTelephoneNumberFormats
         ' belong to no match and become the leading slots. A ~ always starts a new match, so it
         ' cannot occur inside static text. Example: ~CC ~AC-~CN yields "~CC ", "~AC-" and "~CN".
         If mask.IndexOf("~") > 0 Then CheckSplitSign(mask.Substring(0, mask.IndexOf("~")), "")
-        matches = strOE.Match(mask)
+        matches = maskPattern.Match(mask)
         While matches.Success
 
             'aktuelles Trennzeichen auf nichts setzen
@@ -1245,7 +1245,7 @@ Public Class frmTelephoneNumberFormats
     ''' Replaces the element of the right-clicked slot. Choosing static text asks for the text
     ''' again, because the shortcut was reset to ~ZT.
     ''' </summary>
-    Private Sub ChangeElementToXX_Click(sender As Object, e As System.EventArgs)
+    Private Sub ChangeElement_Click(sender As Object, e As System.EventArgs)
         'get current element and change
         listOfSlots.Item(ChangeAdditionalTextToolStripMenuItem.Tag.Tag).ShortCut = sender.Tag.item3
         ' Image.Tag holds the icon index stored by buildContextMenu; sender.Tag holds (-1, display

@@ -64,8 +64,6 @@ Partial Public Class AddinModule
 
   Private Sub AddinModule_AddinInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.AddinInitialize
     Dim strCurrLang As String
-    Dim strProductName As String = AppDomain.CurrentDomain.BaseDirectory
-    strProductName = AddSlash(strProductName)
 
     gobjApplication = OutlookApp
     gobjOutlook = OutlookApp
@@ -141,8 +139,6 @@ Partial Public Class AddinModule
     End Try
   End Sub
   Private Sub AddinModule_AddinBeginShutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.AddinBeginShutdown
-    Dim strProductName As String = AppDomain.CurrentDomain.BaseDirectory
-    strProductName = AddSlash(strProductName)
 
     ' Finalize ItemEvent-Class
     If Not outlookItemEvents Is Nothing Then

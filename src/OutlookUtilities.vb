@@ -66,7 +66,6 @@ Module OutlookUtilities
         possibleProps.Add("0x5D01001F")
         possibleProps.Add("0x5D0A001F")
 
-        Dim propNames As ArrayList = possibleProps
         Dim propName As String = String.Empty
         Dim propertyAccessor As PropertyAccessor = Nothing
 
@@ -78,9 +77,9 @@ Module OutlookUtilities
             If senderSMTPAddress.ToLower().StartsWith("/o") Then
                 propertyAccessor = mailItem.PropertyAccessor
 
-                For i As Integer = 0 To propNames.Count - 1
+                For i As Integer = 0 To possibleProps.Count - 1
                     Try
-                        propName = "http://schemas.microsoft.com/mapi/proptag/" & propNames(i)
+                        propName = "http://schemas.microsoft.com/mapi/proptag/" & possibleProps(i)
                         ' A failed read keeps the previous value, so if neither property works the
                         ' "/o" address is what gets returned.
                         senderSMTPAddress = propertyAccessor.GetProperty(propName)

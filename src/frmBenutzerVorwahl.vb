@@ -215,14 +215,12 @@ Public Class frmBenutzerVorwahl
 
         Dim myCountryCode As String = ""
         Dim myNumberCode As String = ""
-        Dim myCityName As String = ""
         Dim xmlCountries As XmlNode
 
         For Each row As DataGridViewRow In dgvBenutzerVorwahlen.SelectedRows
             ' The "+" is removed so the value matches the prefix attribute stored in the document.
             myCountryCode = Regex.Replace(row.Cells(0).Value, "[^0-9]", "")
             myNumberCode = row.Cells(1).Value
-            myCityName = row.Cells(2).Value
             dgvBenutzerVorwahlen.Rows.Remove(row)
 
             xmlCountries = refXMLDocument.SelectSingleNode("/countries/country[@prefix='" & myCountryCode & "']/numbers/number[@prefix='" & myNumberCode & "']")

@@ -279,7 +279,6 @@ Partial Public Class frmMainWindow
     Private Sub btnKontaktorder_Click(sender As Object, e As EventArgs) _
         Handles btnKontaktorder.Click, btnKontaktorderFax.Click
 
-        Dim progress As frmProgress
         Dim destinFolder As Redemption.RDOFolder2 = Nothing
         Dim [nameSpace] As Outlook.NameSpace = Nothing
         Dim currentFolder As Outlook.MAPIFolder = Nothing
@@ -372,8 +371,6 @@ Partial Public Class frmMainWindow
             ' Finally also runs on every Exit Sub inside Try, so the preview is refreshed even
             ' after a cancel or a rejected folder.
             Call updatePreview()
-
-            progress = Nothing
 
             If [nameSpace] IsNot Nothing Then
                 If Marshal.IsComObject([nameSpace]) Then Marshal.ReleaseComObject([nameSpace])

@@ -25,7 +25,7 @@ Partial Public Class frmMainWindow
         ' Parent can be Nothing, and the folder line is only logged when it is not. FolderPath is
         ' read late-bound.
         If Not contact.Parent Is Nothing Then
-            outputLog = CStr(outputLog & My.Resources.AddInResources.txtFolder + ":  " + contact.Parent.FolderPath & vbNewLine)
+            outputLog = outputLog & My.Resources.AddInResources.txtFolder + ":  " + contact.Parent.FolderPath & vbNewLine
         End If
         outputLog += "---------------------------------------------------------------------------" + vbNewLine
 
@@ -535,27 +535,23 @@ Partial Public Class frmMainWindow
         Dim arrCountries As List(Of String) = Nothing
         Dim selectedCountry As String = String.Empty
 
-        Dim newCountry As String
         arrCountries = New List(Of String)
 
         If Not currContItem.BusinessAddressCountry Is Nothing Then
-            If Not String.IsNullOrEmpty(CStr(currContItem.BusinessAddressCountry)) Then
-                newCountry = currContItem.BusinessAddressCountry
-                arrCountries.Add(newCountry)
+            If Not String.IsNullOrEmpty(currContItem.BusinessAddressCountry) Then
+                arrCountries.Add(currContItem.BusinessAddressCountry)
                 selectedCountry = currContItem.BusinessAddressCountry
             End If
         End If
         If Not currContItem.HomeAddressCountry Is Nothing Then
-            If Not String.IsNullOrEmpty(CStr(currContItem.HomeAddressCountry)) Then
-                newCountry = currContItem.HomeAddressCountry
-                arrCountries.Add(newCountry)
+            If Not String.IsNullOrEmpty(currContItem.HomeAddressCountry) Then
+                arrCountries.Add(currContItem.HomeAddressCountry)
                 selectedCountry = currContItem.HomeAddressCountry
             End If
         End If
         If Not currContItem.OtherAddressCountry Is Nothing Then
-            If Not String.IsNullOrEmpty(CStr(currContItem.OtherAddressCountry)) Then
-                newCountry = currContItem.OtherAddressCountry
-                arrCountries.Add(newCountry)
+            If Not String.IsNullOrEmpty(currContItem.OtherAddressCountry) Then
+                arrCountries.Add(currContItem.OtherAddressCountry)
                 selectedCountry = currContItem.OtherAddressCountry
             End If
         End If

@@ -493,7 +493,6 @@ Public Class frmTelephoneNumberFormats
 
     Private Sub splitLabel_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs)
 
-        Dim currentLabel As Label = sender
         Dim iteratorBool = False
         'ungleich dem beweglichen Cursor Button
         If e.Data.GetDataPresent("System.Windows.Forms.Button") Then
@@ -585,8 +584,6 @@ Public Class frmTelephoneNumberFormats
     End Sub
 
     Private Sub splitLabel_DragLeave(sender As Object, e As System.EventArgs)
-        Dim currentLabel As Label = sender
-
         'es wird nur ein neues button erzeugt, wenn der neue List.count != altes list.count ist
 
         If Not mouseIsDown Then
@@ -1027,7 +1024,6 @@ Public Class frmTelephoneNumberFormats
         ' Display texts are joined with no delimiter, so split signs appear as their own
         ' characters between the element names.
         GetElements = String.Empty
-        Dim first As Boolean = True
 
         For Each Element In listOfSlots
             GetElements += Element.Text
@@ -1073,9 +1069,7 @@ Public Class frmTelephoneNumberFormats
         Dim matches As System.Text.RegularExpressions.Match
 
         Dim tmpElement As TelephoneNumberElement
-        Dim tmpHelpString As String = String.Empty
         Dim tmpAdditionalText As String = String.Empty
-        Dim tmpAdditionalBracket As String = String.Empty
 
         listOfSlots.Clear()
 

@@ -588,10 +588,6 @@ WeiterSuchenAb:
     Dim TimeSep As String = System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.TimeSeparator
     Dim S, D, T
 
-    '' Local variables.
-    Dim varDateTime = Nothing
-    Dim varDate = Nothing
-    Dim varTime = Nothing
 
     On Error Resume Next '' Initialize error handler.
     S = Split(strDate, " ")
@@ -768,7 +764,6 @@ WeiterSuchenAb:
   End Function
 
   Public Function CreatePathDirs(ByVal strPath As String) As Boolean
-    Dim di As IO.DirectoryInfo
 
     Try
       If System.IO.Directory.Exists(SubSlash(strPath)) Or strPath.Trim = "" Then
@@ -967,15 +962,12 @@ WeiterSuchenAb:
 
   Public Function AdjustedPath(str As String, ctrl As Control, Optional UseMaxWidth As Boolean = False, Optional UseFixedWidth As Integer = 0, Optional UseFont As Font = Nothing) As String
     Dim dotWidth As Integer
-    Dim opSide As Integer
-    Dim newopSide As Integer
     Dim WegLi As Integer
     Dim WegRe As Integer
     Dim strTemp As String
     Dim Margin As Integer = 0
     Dim DotsString As String = "[...]"
     Dim colWidth As Integer
-    Dim colgraphics As Graphics
 
     On Error Resume Next '(Remplace le GoTo)
     If UseMaxWidth Then
@@ -1008,8 +1000,6 @@ WeiterSuchenAb:
 
   Public Function AdjustedPath2(str As String, ctrl As Control, ExtraSpace As Integer) As String
     Dim dotWidth As Integer
-    Dim opSide As Integer
-    Dim newopSide As Integer
     Dim WegLi As Integer
     Dim WegRe As Integer
     Dim strTemp As String
@@ -1114,11 +1104,10 @@ WeiterSuchenAb:
   End Sub
 
   Public Function PlayWave(Optional ByVal lpszName As String = "SystemAsterisk", Optional dwFlags As Integer = SND_ASYNC, Optional ForceSound As Boolean = False)
-    Dim retVal As Integer
 
     On Error Resume Next
     If Not DoSounds And Not ForceSound Then Exit Function
-    retVal = PlaySound(lpszName, 0, dwFlags)
+    PlaySound(lpszName, 0, dwFlags)
   End Function
 
   Public Sub NochNicht(Optional ByVal strMsg As String = "", Optional ByVal AsTopMost As Boolean = False)
@@ -1243,7 +1232,6 @@ WeiterSuchenAb:
   End Sub
 
   Public Function AppDataPath() As String
-    Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
     Dim appPath As String
     Dim CompName As String = "SmartTools"
     Dim Reg As String
@@ -1368,7 +1356,7 @@ WeiterSuchenAb:
         Exit For
       End If
     Next
-    If i = 4 Then 'Mapped drive
+    If i = IO.DriveType.Network Then 'Mapped drive
       rc = WNetGetConnection(strPath.Substring(0, 2), MapName, MapName.Length)
       If rc = 0 Then  'No Error
         MapName = MapName.Trim
@@ -1388,7 +1376,6 @@ WeiterSuchenAb:
 
   Public Function NetworkDomainName() As String
     Dim strDomain As String
-    Dim appPath As String
 
     NetworkDomainName = "???"
     If My.Computer.Network.IsAvailable Then
@@ -1514,7 +1501,6 @@ WeiterSuchenAb:
 
     Dim SaveFile1 As New SaveFileDialog
     Dim result As DialogResult
-    Dim Win32 As System.Windows.Forms.IWin32Window
 
     On Error Resume Next
     SaveFile = ""
@@ -1557,7 +1543,6 @@ WeiterSuchenAb:
 
   Public Function OpenFolder(ByVal strTitle As String, ByVal strPath As String, Optional blnNewFolder As Boolean = False) As String
     Dim dlgFolder As New FolderBrowserDialog
-    Dim Win32 As System.Windows.Forms.IWin32Window
 
     On Error Resume Next
     OpenFolder = ""
@@ -1580,7 +1565,6 @@ WeiterSuchenAb:
                            Optional ByVal CheckFileExists As Boolean = True) As String
 
     Dim dlgFile As New Windows.Forms.OpenFileDialog
-    Dim Win32 As System.Windows.Forms.IWin32Window
 
     Try
       System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
@@ -1831,7 +1815,7 @@ WeiterSuchenAb:
       pfx0 = StrDup(4 - cntRes, "0")
       aSX = aSX & pfx0
     End If
-    Return CStr(aSX)
+    Return aSX
   End Function
 
 #Region "Ctrl-Array bestimmen"
@@ -1943,11 +1927,7 @@ WeiterSuchenAb:
   End Function
 
   Public Function SaveTextFile(ByVal strData As String, ByVal strFName As String, Optional ec As System.Text.Encoding = Nothing) As Boolean
-    Dim fileStream As FileStream
     Dim streamWriter As StreamWriter
-    Dim lastPos As Long
-    Dim strTemp As String
-    Dim retval As Boolean = False
 
     If FileExists(strFName) Then Kill(strFName)
     Try
@@ -2121,7 +2101,7 @@ WeiterSuchenAb:
   End Sub
 
   Public Sub InfoProVersion(Optional ByVal strAddMsg As String = "", Optional ByVal ByMail As Boolean = False, Optional ByVal strInfos As String = "")
-    Dim strMsg As String = "", ButtonArray As Object, SentResult As Integer, ReturnCode As Integer
+    Dim strMsg As String = "", ButtonArray As Object, SentResult As Integer
     Dim DefBtn As Integer
 
     On Error Resume Next
@@ -2209,7 +2189,6 @@ WeiterSuchenAb:
   End Function
 
   Public Function SwitchToAddIn(ByVal strAddInData As String) As Boolean
-    Dim ci As Integer
     Dim strAddInProgId As String
     Dim AddInObj As Object
     Dim gefunden As Boolean
@@ -2394,7 +2373,7 @@ WeiterSuchenAb:
 
       For Each app As Process In apps
         If app.MainWindowTitle.ToLower.Contains(appTitle.ToLower) Then
-          If showMaximized Then ShowWindow(app.MainWindowHandle, 3)
+          If showMaximized Then ShowWindow(app.MainWindowHandle, SW_SHOWMAXIMIZED)
           SetForegroundWindow(app.MainWindowHandle)
           Exit For
         End If

@@ -89,9 +89,7 @@ Public Module modOutlookSubs
         '           xhdrName    Name des Header Felds
         '   Out:    Wert des Header Felds, "" wenn nicht da
         '=================================================================
-        Dim strRet As String = String.Empty
         Dim propValue As Object
-        Dim lstClsd As New List(Of String)
         Try
             ' Any failure, including a header that was never set, yields "" without logging, so a
             ' missing header is not treated as an error.
@@ -182,7 +180,6 @@ Public Module modOutlookSubs
         Dim strMode As String = String.Empty
         Dim hVal As String = String.Empty
         Dim fld1 As RDO.RDOFolder2 = Nothing, fld2 As RDO.RDOFolder2 = Nothing, fld3 As RDO.RDOFolder2 = Nothing
-        Dim cntItem As RDO.RDOContactItem = Nothing
 
 
         Try

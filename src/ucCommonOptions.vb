@@ -67,7 +67,7 @@ Partial Public Class ucCommonOptions
 
   Private Sub ucCommonOptions_Load(sender As Object, e As EventArgs) Handles Me.Load
     Dim sLanguage As String
-    Dim lLang As Integer, lItem As Integer, i As Integer
+    Dim lLang As Integer, i As Integer
     Dim aImage As Image = Nothing
 
     On Error Resume Next
@@ -214,11 +214,9 @@ Partial Public Class ucCommonOptions
   End Sub
   '
   Private Sub clLanguage_SelectedIndexChanged(sender As Object, e As EventArgs) Handles clLanguage.SelectedIndexChanged
-    Dim bFlag As Boolean = False
-
     ' Startup stays True until the end of Load, so setting SelectedIndex while the list is filled
     ' does not trigger SwitchLanguage or save a language.
-    If Startup Or bFlag Then Exit Sub
+    If Startup Then Exit Sub
     SwitchLanguage()
 
   End Sub
@@ -277,7 +275,7 @@ Partial Public Class ucCommonOptions
   '
   Private Sub btnLOGExplorer_Click(sender As Object, e As EventArgs) Handles btnLOGExplorer.Click
     On Error Resume Next
-    Call SendMessage(btnLOGExplorer.Handle, 8, 0, 0)
+    Call SendMessage(btnLOGExplorer.Handle, WM_KILLFOCUS, 0, 0)
     If Not FileExists(gobjLogger.FilePath) Then
       MsgBoxError(IIf(CurrLang = 0, "LOG-Datei nicht gefunden...", "LOG file not found..."), "", "", False)
     Else
@@ -287,7 +285,7 @@ Partial Public Class ucCommonOptions
   '
   Private Sub btnLOGNotepad_Click(sender As Object, e As EventArgs) Handles btnLOGNotepad.Click
     On Error Resume Next
-    Call SendMessage(btnLOGNotepad.Handle, 8, 0, 0)
+    Call SendMessage(btnLOGNotepad.Handle, WM_KILLFOCUS, 0, 0)
     If Not FileExists(gobjLogger.FilePath) Then
       MsgBoxError(IIf(CurrLang = 0, "LOG-Datei nicht gefunden...", "LOG file not found..."), "", "", False)
     Else
@@ -297,7 +295,7 @@ Partial Public Class ucCommonOptions
   '
   Private Sub btnLOGClipboard_Click(sender As Object, e As EventArgs) Handles btnLOGClipboard.Click
     On Error Resume Next
-    Call SendMessage(btnLOGClipboard.Handle, 8, 0, 0)
+    Call SendMessage(btnLOGClipboard.Handle, WM_KILLFOCUS, 0, 0)
     If Not FileExists(gobjLogger.FilePath) Then
       MsgBoxError(IIf(CurrLang = 0, "LOG-Datei nicht gefunden...", "LOG file not found..."), "", "", False)
     Else
@@ -307,7 +305,7 @@ Partial Public Class ucCommonOptions
   '
   Private Sub btnLOGDelete_Click(sender As Object, e As EventArgs) Handles btnLOGDelete.Click
     On Error Resume Next
-    Call SendMessage(btnLOGDelete.Handle, 8, 0, 0)
+    Call SendMessage(btnLOGDelete.Handle, WM_KILLFOCUS, 0, 0)
     If FileExists(gobjLogger.FilePath) Then
       ' Confirmation is asked only when the file exists; otherwise Reset runs without asking.
       If Not MsgBoxJN(IIf(CurrLang = 0, "LOG-Datei wirklich löschen?", "Really delete LOG file?") & vbCrLf & vbCrLf & gobjLogger.FilePath, eIcons.vbQuestion, "") Then Exit Sub
@@ -338,9 +336,6 @@ Partial Public Class ucCommonOptions
   End Sub
   '
   Private Sub grpProto_LocationChanged(sender As Object, e As EventArgs) Handles grpProto.LocationChanged
-    Dim grpP As GroupBox = grpProto
-    Dim intL As Integer
-    grpP = Nothing
 
   End Sub
   '

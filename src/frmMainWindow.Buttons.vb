@@ -5,11 +5,6 @@ Namespace RenreDex
 Partial Public Class frmMainWindow
     Inherits System.Windows.Forms.Form
 
-#Region " Member Variables "
-    'wenn true, wird momentan intern eine Bearbeitung der Dropdown Listen durchgeführt 
-
-#End Region
-
     ''' <summary>
     ''' Every change of the minimum length refreshes the preview.
     ''' </summary>

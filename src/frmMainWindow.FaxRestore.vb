@@ -5,12 +5,6 @@ Namespace RenreDex
 Partial Public Class frmMainWindow
     Inherits System.Windows.Forms.Form
 
-#Region " "
-#End Region
-
-#Region " Variables "
-#End Region
-
 #Region " Private Methods "
 
     ''' <summary>

@@ -12,23 +12,6 @@ Namespace RenreDex
 Partial Public Class frmMainWindow
     Inherits System.Windows.Forms.Form
 
-#Region " Declarations "
-
-#Region " Variables for formating Numbers "
-
-#End Region
-
-#Region " Variables for formating a single number "
-
-#End Region
-
-#Region "Variable for field preview"
-
-
-#End Region
-
-#End Region
-
 #Region " Standard operation events "
 
     Private Sub btnStandardAutom_Click(sender As System.Object, e As System.EventArgs) Handles btnStandardAutom.Click

@@ -11,14 +11,6 @@ Namespace RenreDex
 Partial Public Class frmMainWindow
     Inherits System.Windows.Forms.Form
 
-    'Dialoge
-
-    'Outlook
-
-    'Applikation
-
-
-
     Public Sub MainWindow_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' A cancelled close keeps the window and everything it holds.

@@ -42,13 +42,16 @@ Partial Public Class frmMainWindow
 #End Region
 
 #Region "PRIVATE VARIABLES"
+    'wenn true, wird momentan intern eine Bearbeitung der Dropdown Listen durchgeführt 
     Private faxPrivateUpdate As Boolean = False
     Private faxGeschäftlichUpdate As Boolean = False
     Private weiteresFaxUpdate As Boolean = False
 
+    'Dialoge
     Private objBenutzerVorwahl As frmBenutzerVorwahl 'reference for initialization
     Private objRufnummer As frmRufnummer 'reference for initialization
 
+    'Outlook
     ''' <summary>
     ''' These start as Nothing, so any use must check for Nothing first.
     ''' </summary>
@@ -71,6 +74,7 @@ Partial Public Class frmMainWindow
 
     Public arrSelectedDatafields As New List(Of Integer) 'work copy of allowed datafields
 
+    'Applikation
     ''' <summary>
     ''' This is the roaming per-user application data folder. The path already ends in a backslash,
     ''' so a file name can be appended directly.

@@ -5,22 +5,22 @@ Partial Public Class frmMainWindow
     Inherits System.Windows.Forms.Form
 
     Public Sub loadAutomatic()
-        Dim strArray As String = ""
+        Dim strDatafields As String = ""
 
-        strArray = GetSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", "")
+        strDatafields = GetSetting("DranoNia", "OlFormatNumbers", "TelephoneDataFieldsAuto", "")
 
         ' A policy value under HKCU\Software\Policies overrides the user's own saved data field
         ' list, so an administrator can fix the fields.
         If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers") IsNot Nothing Then
             If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFields") IsNot Nothing Then
-                strArray = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFields"))
+                strDatafields = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Policies\DranoNia\OlFormatNumbers").GetValue("DataFields"))
             End If
         End If
 
-        If strArray <> "" Then
+        If strDatafields <> "" Then
             ' Each entry must be an integer, as in "1;4;7". The values are appended, so
             ' arrSelectedDatafields must already exist and is not cleared here.
-            Dim daten As String() = strArray.Split(New String() {";"}, StringSplitOptions.None)
+            Dim daten As String() = strDatafields.Split(New String() {";"}, StringSplitOptions.None)
             For Each datenfeld As String In daten
                 Dim datensatzIndex As Integer = CInt(datenfeld)
                 arrSelectedDatafields.Add(datensatzIndex)
@@ -70,7 +70,7 @@ Partial Public Class frmMainWindow
         Dim contactNode As Xml.XmlNode
         Dim faxNode As Xml.XmlNode
         Dim logDataReader As System.IO.StreamReader
-        Dim strAttribute As Xml.XmlAttribute
+        Dim xmlAtt As Xml.XmlAttribute
         Dim strLogEntry As String = ""
         Dim logEntryArr As String()
 
@@ -99,25 +99,25 @@ Partial Public Class frmMainWindow
 
                 If contactNode Is Nothing Then
                     contactNode = Me.XMLDocumentFaxLog.CreateElement("contact")
-                    strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("id")
-                    strAttribute.Value = logEntryArr(0)
-                    contactNode.Attributes.Append(strAttribute)
+                    xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("id")
+                    xmlAtt.Value = logEntryArr(0)
+                    contactNode.Attributes.Append(xmlAtt)
                     xmlRootNode.AppendChild(contactNode)
                 End If
 
                 faxNode = Me.XMLDocumentFaxLog.CreateElement("faxnumber")
 
-                strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("from")
-                strAttribute.Value = logEntryArr(1)
-                faxNode.Attributes.Append(strAttribute)
+                xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("from")
+                xmlAtt.Value = logEntryArr(1)
+                faxNode.Attributes.Append(xmlAtt)
 
-                strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("to")
-                strAttribute.Value = logEntryArr(2)
-                faxNode.Attributes.Append(strAttribute)
+                xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("to")
+                xmlAtt.Value = logEntryArr(2)
+                faxNode.Attributes.Append(xmlAtt)
 
-                strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("prefix")
-                strAttribute.Value = logEntryArr(3)
-                faxNode.Attributes.Append(strAttribute)
+                xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("prefix")
+                xmlAtt.Value = logEntryArr(3)
+                faxNode.Attributes.Append(xmlAtt)
 
                 contactNode.AppendChild(faxNode)
 
@@ -160,16 +160,16 @@ Partial Public Class frmMainWindow
         Dim contactNode As Xml.XmlNode
         Dim faxNode As Xml.XmlNode
         Dim rootNode As Xml.XmlNode
-        Dim strAttribute As Xml.XmlAttribute
+        Dim xmlAtt As Xml.XmlAttribute
 
         contactNode = Me.XMLDocumentFaxLog.SelectSingleNode("/log/contact[@id='" & contactId & "']")
 
         If contactNode Is Nothing Then
             rootNode = Me.XMLDocumentFaxLog.SelectSingleNode("/log")
             contactNode = Me.XMLDocumentFaxLog.CreateElement("contact")
-            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("id")
-            strAttribute.Value = contactId
-            contactNode.Attributes.Append(strAttribute)
+            xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("id")
+            xmlAtt.Value = contactId
+            contactNode.Attributes.Append(xmlAtt)
             rootNode.AppendChild(contactNode)
         End If
 
@@ -180,17 +180,17 @@ Partial Public Class frmMainWindow
         If faxNode Is Nothing Then
             faxNode = Me.XMLDocumentFaxLog.CreateElement("faxnumber")
 
-            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("from")
-            strAttribute.Value = CStr(fromId)
-            faxNode.Attributes.Append(strAttribute)
+            xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("from")
+            xmlAtt.Value = CStr(fromId)
+            faxNode.Attributes.Append(xmlAtt)
 
-            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("to")
-            strAttribute.Value = CStr(toId)
-            faxNode.Attributes.Append(strAttribute)
+            xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("to")
+            xmlAtt.Value = CStr(toId)
+            faxNode.Attributes.Append(xmlAtt)
 
-            strAttribute = Me.XMLDocumentFaxLog.CreateAttribute("prefix")
-            strAttribute.Value = prefix
-            faxNode.Attributes.Append(strAttribute)
+            xmlAtt = Me.XMLDocumentFaxLog.CreateAttribute("prefix")
+            xmlAtt.Value = prefix
+            faxNode.Attributes.Append(xmlAtt)
 
             contactNode.AppendChild(faxNode)
         Else

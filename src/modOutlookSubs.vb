@@ -1839,7 +1839,6 @@ Done:
     ''' </summary>
     Public Function IsDrafts(ByRef objExpl As Outlook.Explorer) As Boolean
 
-        Dim blnAcc As Boolean = True
         Dim RDOCurrFolder As RDO.RDOFolder2 = Nothing
         Dim RDOOutboxFolder As RDO.RDOFolder2 = Nothing
 
@@ -1876,7 +1875,6 @@ Done:
     ''' </summary>
     Public Function IsOutbox(ByRef objExpl As Outlook.Explorer) As Boolean
 
-        Dim blnAcc As Boolean = True
         Dim RDOCurrFolder As RDO.RDOFolder2 = Nothing
         Dim RDOOutboxFolder As RDO.RDOFolder2 = Nothing
 

@@ -177,7 +177,6 @@ Module modWinForms
         Dim strText As String
         Dim cr As Object
         Dim MousIsActive As Boolean = False
-        Dim bFoundIt As Boolean = False
 
         On Error Resume Next
 
